@@ -182,7 +182,7 @@ Public Class frmAnnexure3
                 Exit Sub
             End If
         End If
-        Call frmSelectEducator.Show()
+        Call frmAnnexure4.Show()
         setStatus()
         Me.Close()
     End Sub

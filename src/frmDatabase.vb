@@ -32,7 +32,7 @@ Public Class frmDatabase
                     ShowError("The application has experienced an ERROR." & vbCrLf & _
                               "It failed to create a database file in " & DestinationDirectoryPath & ".Check the log file for details.", "Error Message")
 
-                    ' Rethrowing skips setting CurrentDatabase and opening frmSelectCollege after
+                    ' Rethrowing skips setting CurrentDatabase and opening frmAddCollege after
                     ' a failed copy.
                     Throw
                 End Try
@@ -47,7 +47,7 @@ Public Class frmDatabase
                 Exit Sub
             End If
 
-            frmSelectCollege.Show()
+            frmAddCollege.Show()
             Me.Close()
         Catch ex As Exception
             LogError(ex, "")

@@ -146,7 +146,7 @@ Public Class frmSelectDatabase
 
             Else
                 'the college does not exists so show the select college form
-                frmSelectCollege.Show()
+                frmAddCollege.Show()
                 Me.Hide()
             End If
 
@@ -177,7 +177,7 @@ Public Class frmSelectDatabase
                 Me.Hide()
             Else
                 Me.Cursor = Cursors.Default
-                frmSelectCollege.Show()
+                frmAddCollege.Show()
                 Me.Hide()
             End If
 

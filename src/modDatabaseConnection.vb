@@ -26,13 +26,17 @@ Module modDatabaseConnection
             MsgBox("Could not close connection")
         End Try
     End Sub
-    Public Sub ExecuteNonResultQuery(query As String)
+    Public Sub ExecuteNonResultQuery(query As String, ParamArray values() As Object)
         ' Each call opens its own connection rather than the shared cn. It reads CurrentDatabase
         ' at call time, so that must be set first.
         Using newcon = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & CurrentDatabase & ";Persist Security Info=True;Jet OLEDB:Database Password=<database-password>")
             Try
                 newcon.Open()
                 Using comm = New OleDbCommand(query, newcon)
+                    ' Values for the query's ? placeholders, in order.
+                    For Each v In values
+                        comm.Parameters.AddWithValue("", v)
+                    Next
                     comm.ExecuteNonQuery()
                 End Using
             Catch ex As Exception
@@ -46,11 +50,14 @@ Module modDatabaseConnection
             End Try
         End Using
     End Sub
-    Public Function ExecuteResultQuery(query As String) As DataTable
+    Public Function ExecuteResultQuery(query As String, ParamArray values() As Object) As DataTable
         Using newcon = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & CurrentDatabase & ";Persist Security Info=True;Jet OLEDB:Database Password=<database-password>")
             Try
                 newcon.Open()
                 Using comm = New OleDbCommand(query, newcon)
+                    For Each v In values
+                        comm.Parameters.AddWithValue("", v)
+                    Next
                     Dim da = New OleDbDataAdapter
                     da.SelectCommand = comm
                     Dim dt = New DataTable("Results")
