@@ -43,7 +43,7 @@ Public Class frmQualifications1
             Exit Sub
         End If
 
-        Call ExecuteNonResultQuery("Update tbl_Personnel set REQV = " & txt & " where IDNumber = '" & safesql(gEducatorID) & "'")
+        Call ExecuteNonResultQuery("Update tbl_Personnel set REQV = " & IIf(txt = vbNullString, "Null", txt) & " where IDNumber = '" & safesql(gEducatorID) & "'")
 
 
         ' Only codes below 33 are deleted, so rows with higher codes that this page does not show

@@ -294,7 +294,9 @@ Namespace AxFPSpread
             End Get
             Set(v As Color)
                 EnsureLayout()
-                If InSheet(Col, Row) Then Sheet.Rows(Row - 1).Cells(Col - 1).Style.BackColor = v
+                If Not InSheet(Col, Row) Then Return
+                Sheet.Rows(Row - 1).Cells(Col - 1).Style.BackColor = v
+                Sheet.InvalidateCell(Col - 1, Row - 1)
             End Set
         End Property
 
