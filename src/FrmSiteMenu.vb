@@ -434,7 +434,7 @@ Public Class frmSiteMenu
         'Date: October 1, 2014
 
         If gStatus = 0 Then
-            Application.Exit()
+            ExitProgram()
         Else
             resetStatus()
         End If

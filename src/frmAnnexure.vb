@@ -137,7 +137,7 @@ Public Class frmAnnexure
 
         ' A gStatus of 0 ends the whole application; the navigation handlers call setStatus just
         ' before Close.
-        If gStatus = 0 Then Application.Exit() Else resetStatus()
+        If gStatus = 0 Then ExitProgram() Else resetStatus()
     End Sub
 
     Private Sub grid_EditChange(ByVal sender As System.Object, ByVal e As AxFPSpread._DSpreadEvents_EditChangeEvent) Handles grid.EditChange

@@ -146,7 +146,7 @@ Public Class frmAnnexure2
     Private Sub frmAnnexure2_FormClosing(sender As System.Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' Closing the window any other way while gStatus is 0 quits the program.
         If gStatus = 0 Then
-            Application.Exit()
+            ExitProgram()
         Else
             resetStatus()
         End If

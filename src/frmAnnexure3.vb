@@ -191,7 +191,7 @@ Public Class frmAnnexure3
         ' A close with gStatus 0 ends the whole application. The navigation handlers call
         ' setStatus before Close.
         If gStatus = 0 Then
-            Application.Exit()
+            ExitProgram()
         Else
             resetStatus()
         End If

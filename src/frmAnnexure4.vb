@@ -166,7 +166,7 @@ Public Class frmAnnexure4
 
     Private Sub frmAnnexure4_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         If gStatus = 0 Then
-            Application.Exit()
+            ExitProgram()
         Else
             resetStatus()
         End If

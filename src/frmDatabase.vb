@@ -5,7 +5,7 @@ Public Class frmDatabase
 
     Private Sub cmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
         If ShowQuestion("Are you sure you want to exit the program?", "User Question?") Then
-            Application.Exit()
+            ExitProgram()
         End If
     End Sub
 

@@ -338,7 +338,7 @@ Public Class frmEducatorData
         If gStatus = 0 Then
             ' A gStatus of 0 ends the application here. The navigation buttons call setStatus
             ' before they close this form.
-            Application.Exit()
+            ExitProgram()
         Else
             'reset gstatus
             resetStatus()

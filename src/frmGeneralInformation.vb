@@ -368,7 +368,7 @@ Public Class frmGeneralInformation
     ''' </summary>
     Private Sub frmGeneralInformation_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
         If gStatus = 0 Then
-            Application.Exit()
+            ExitProgram()
         Else
             resetStatus()
         End If

@@ -490,7 +490,7 @@ Public Class frmGeneralInformation2
     ''' </summary>
     Private Sub frmGeneralInformation_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
         If gStatus = 0 Then
-            Application.Exit()
+            ExitProgram()
         Else
             resetStatus()
         End If

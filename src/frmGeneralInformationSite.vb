@@ -269,7 +269,7 @@ Public Class frmGeneralInformationSite
     Private Sub frmGeneralInformation_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' When gStatus is 0, closing the form exits the whole application.
         If gStatus = 0 Then
-            Application.Exit()
+            ExitProgram()
         Else
             resetStatus()
         End If

@@ -177,7 +177,7 @@ Public Class frmLearnerInformation
 
         ' When gStatus is 0, closing this form ends the whole application.
         If gStatus = 0 Then
-            Application.Exit()
+            ExitProgram()
         Else
             Call resetStatus()
         End If

@@ -21,7 +21,7 @@ Public Class frmMainMenu
 
         ' The application exits only after the user confirms. Otherwise the menu stays open.
         If ShowQuestion("Are you sure you want to exit the program?", "User Question?") = True Then
-            Application.Exit()
+            ExitProgram()
         End If
 
     End Sub
@@ -181,7 +181,7 @@ Public Class frmMainMenu
     ''' </summary>
     Private Sub frmMainMenu_FormClosing(sender As System.Object, e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         If gStatus = 0 Then
-            Application.Exit()
+            ExitProgram()
         Else
             resetStatus()
         End If

@@ -274,7 +274,7 @@ emptyrow:
         ' Navigation handlers call setStatus before Close for this check. When gStatus is 0, the
         ' whole application exits.
         If gStatus = 0 Then
-            Application.Exit()
+            ExitProgram()
         Else
             resetStatus()
         End If

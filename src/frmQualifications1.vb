@@ -143,7 +143,7 @@ Public Class frmQualifications1
     Private Sub frmQualifications1_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         ' When gStatus is 0 the close ends the whole application.
         If gStatus = 0 Then
-            Application.Exit()
+            ExitProgram()
         Else
             resetStatus()
         End If

@@ -88,7 +88,7 @@ Public Class frmQualifications2
     Private Sub frmQualifications2_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         ' When gStatus is 0 the close ends the whole application.
         If gStatus = 0 Then
-            Application.Exit()
+            ExitProgram()
         Else
             resetStatus()
         End If

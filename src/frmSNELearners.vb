@@ -129,7 +129,7 @@ Public Class frmSNELearners
 
     Private Sub frmSNELearners_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         If gStatus = 0 Then
-            Application.Exit()
+            ExitProgram()
         Else
             resetStatus()
         End If

@@ -203,7 +203,7 @@ Public Class frmSelectEducator
     ''' </summary>
     Private Sub frmSelectEducator_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         If gStatus = 0 Then
-            Application.Exit()
+            ExitProgram()
         Else
             resetStatus()
         End If

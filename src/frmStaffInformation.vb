@@ -135,7 +135,7 @@ Public Class frmStaffInformation
     Private Sub frmStaffInformation_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' A gStatus of 0 ends the whole application. Any other value only resets the status.
         If gStatus = 0 Then
-            Application.Exit()
+            ExitProgram()
         Else
             resetStatus()
         End If

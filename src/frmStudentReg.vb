@@ -137,7 +137,7 @@ Public Class frmStudentReg
     Private Sub frmStudentReg_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
         ' When gStatus is 0, closing this form exits the whole application.
         If gStatus = 0 Then
-            Application.Exit()
+            ExitProgram()
         Else
             resetStatus()
         End If

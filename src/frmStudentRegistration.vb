@@ -155,7 +155,7 @@ Public Class frmStudentRegistration
 
     Private Sub frmStudentRegistration_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         If gStatus = 0 Then
-            Application.Exit()
+            ExitProgram()
         Else
             resetStatus()
         End If

@@ -181,7 +181,7 @@ Public Class frmStudentRegistration2
         ' gStatus decides whether closing exits the application, so the navigation buttons call
         ' setStatus before Me.Close.
         If gStatus = 0 Then
-            Application.Exit()
+            ExitProgram()
         Else
             resetStatus()
         End If

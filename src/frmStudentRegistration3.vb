@@ -174,7 +174,7 @@ Public Class frmStudentRegistration3
     Private Sub frmStudenRegistration3_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' When gStatus is 0, closing this form ends the whole application.
         If gStatus = 0 Then
-            Application.Exit()
+            ExitProgram()
         Else
             resetStatus()
         End If

@@ -156,7 +156,7 @@ Public Class frmStudentRegistration4
     Private Sub frmStudenRegistration4_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' Closing the window any other way leaves gStatus at 0 and ends the program.
         If gStatus = 0 Then
-            Call Application.Exit()
+            Call ExitProgram()
         Else
             Call resetStatus()
         End If

@@ -143,7 +143,7 @@ Public Class frmStudentRegistration5
 
     Private Sub frmStudenRegistration5_FormClosing(sender As System.Object, e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         If gStatus = 0 Then
-            Application.Exit()
+            ExitProgram()
         Else
             resetStatus()
         End If

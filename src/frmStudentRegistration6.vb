@@ -142,7 +142,7 @@ Public Class frmStudentRegistration6
 
     Private Sub frmStudentRegistration6_FormClosing(sender As System.Object, e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         If gStatus = 0 Then
-            Application.Exit()
+            ExitProgram()
         Else
             resetStatus()
         End If

@@ -115,8 +115,20 @@ Module modGeneral
     End Function
     Public Sub ExitApplication()
         If ShowQuestion("Are you sure you want to exit the program?") Then
-            Application.Exit()
+            ExitProgram()
         End If
+    End Sub
+
+    Private Exiting As Boolean = False
+    ''' <summary>
+    ''' Application.Exit raises every open form's FormClosing, whose handlers call this again while
+    ''' gStatus is 0. .NET ignores such a nested call; Mono does not, so it is skipped here.
+    ''' </summary>
+    Public Sub ExitProgram()
+        If Exiting Then Exit Sub
+        Exiting = True
+        Application.Exit()
+        Exiting = False
     End Sub
 
 #Region "GRID"
