@@ -74,12 +74,16 @@ Friend Module Ui
         Return texts
     End Function
 
-    ''' <summary>Closes every open screen without ending the program.</summary>
+    ''' <summary>
+    ''' Closes every open screen without ending the program; the events pumped after it also take
+    ''' up the quit message that a test's Application.Exit leaves behind.
+    ''' </summary>
     Friend Sub CloseAll()
         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
             setStatus()
             f.Close()
         Next
         resetStatus()
+        Application.DoEvents()
     End Sub
 End Module
