@@ -7,7 +7,7 @@ Imports System.Threading.Tasks
 Namespace Global.AutoUpdaterDotNET
     Public NotInheritable Class AutoUpdater
         Public Shared Sub Start(url As String)
-            Dim running As Version = Reflection.Assembly.GetEntryAssembly().GetName().Version
+            Dim running As Version = Reflection.Assembly.GetExecutingAssembly().GetName().Version
             Dim ui As Threading.SynchronizationContext = Threading.SynchronizationContext.Current
             Task.Run(Sub() Check(url, running, ui))
         End Sub

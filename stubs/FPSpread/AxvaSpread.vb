@@ -189,11 +189,11 @@ Namespace AxFPSpread
             If makeCell Then
                 Select Case kinds(c, r)
                     Case CellKind.Check
-                        Sheet.Rows(r - 1).Cells(c - 1) = New DataGridViewCheckBoxCell()
+                        Replace(c, r, New DataGridViewCheckBoxCell())
                     Case CellKind.List
                         Dim combo As New DataGridViewComboBoxCell()
                         combo.Items.AddRange(items(c, r).ToArray())
-                        Sheet.Rows(r - 1).Cells(c - 1) = combo
+                        Replace(c, r, combo)
                 End Select
                 Sheet.Rows(r - 1).Cells(c - 1).ReadOnly = locked(c, r) OrElse kinds(c, r) = CellKind.Check
             End If
@@ -204,6 +204,11 @@ Namespace AxFPSpread
                 Case Else : cell.Value = values(c, r)
             End Select
             painting = False
+        End Sub
+        ''' <summary>Puts a cell of another kind in place (assigning Cells(i) inserts on Mono).</summary>
+        Private Sub Replace(c As Integer, r As Integer, cell As DataGridViewCell)
+            Sheet.Rows(r - 1).Cells.RemoveAt(c - 1)
+            Sheet.Rows(r - 1).Cells.Insert(c - 1, cell)
         End Sub
 #End Region
 
@@ -395,7 +400,7 @@ Namespace AxFPSpread
         ''' <summary>Draws the header and each row that holds a filled cell, at the margins (twips).</summary>
         Private Sub PrintPage(sender As Object, e As PrintPageEventArgs)
             Dim left As Single = PrintMarginLeft / 14.4F, y As Single = PrintMarginTop / 14.4F
-            Dim cellWidth As Single = Math.Max(40.0F, (e.PageBounds.Width - 2 * left - 30) / Math.Max(cols, 1))
+            Dim cellWidth As Single = Math.Max(30.0F, (e.MarginBounds.Width - left - 30) / Math.Max(cols, 1))
             Using font As New Font(FontFamily.GenericSansSerif, 8), bold As New Font(FontFamily.GenericSansSerif, 10, FontStyle.Bold)
                 Dim lineHeight As Single = font.GetHeight(e.Graphics) + 2
                 e.Graphics.DrawString(PrintHeader, bold, Brushes.Black, left, y)
@@ -413,7 +418,7 @@ Namespace AxFPSpread
                         End If
                         e.Graphics.DrawString(r.ToString, font, Brushes.Gray, left, y)
                         For Each c As Integer In filled
-                            e.Graphics.DrawString(CellText(c, r), font, Brushes.Black, New RectangleF(left + 30 + (c - 1) * cellWidth, y, cellWidth - 2, lineHeight))
+                            e.Graphics.DrawString(CellText(c, r), font, Brushes.Black, left + 30 + (c - 1) * cellWidth, y)
                         Next
                         y += lineHeight
                     End If

@@ -87,7 +87,7 @@ Public Class StartTests
         Forms.frmSelectDatabase.Show()
         Dim name As String = "List" & Guid.NewGuid.ToString("N")
         Dim path As String = DatabasePath & "\" & name & ".mdb"
-        IO.File.Copy(AppDomain.CurrentDomain.BaseDirectory & "PrivateCollege2021.mdb", path)
+        IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "PrivateCollege2021.mdb"), path)
         CurrentDatabase = path
         ExecuteNonResultQuery("insert into tbl_GeneralCollegeInformation(CollegeEmisNumber, CollegeName, CampusNumber, SurveyYear) values(?, ?, ?, ?)", 903, "Site Only", 4, 2021)
         CloseAll()
