@@ -39,9 +39,9 @@ Public Class frmAnnexure4
 
         Call SetInternationalTotals()
 
-        ' The CountryCD 179 row must equal gTotalSouthAfricans before anything is saved. A missing
+        ' The CountryCD 167 row must equal gTotalSouthAfricans before anything is saved. A missing
         ' row or blank quantity counts as "0".
-        strSQL = "Select * from tbl_AnnexureA where CollegeEmisNumber = " & gCollegeEMIS & " and CampusEmisnumber = " & gCampusEMIS & " and SurveyYear = " & gYear & " and CountryCD = 179"
+        strSQL = "Select * from tbl_AnnexureA where CollegeEmisNumber = " & gCollegeEMIS & " and CampusEmisnumber = " & gCampusEMIS & " and SurveyYear = " & gYear & " and CountryCD = 167"
         dt = ExecuteResultQuery(strSQL)
         Try
             strQlty = dt.Rows(0).Item("Quantity").ToString.Trim

@@ -365,6 +365,7 @@ Namespace AxFPSpread
         End Sub
 
         Private Sub SheetEditing(sender As Object, e As DataGridViewEditingControlShowingEventArgs)
+            If e.Control Is Nothing Then Return
             RemoveHandler e.Control.TextChanged, AddressOf EditorTextChanged
             AddHandler e.Control.TextChanged, AddressOf EditorTextChanged
         End Sub
