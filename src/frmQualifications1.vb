@@ -76,8 +76,8 @@ Public Class frmQualifications1
     Private Sub GetLecturerQualifications()
         ' Column 3 is cleared before reloading so ticks removed in the database do not stay on
         ' screen.
-        gridQual.ClearRange(1, 3, 1, 3, True)
-        gridQual.ClearRange(4, 3, 38, 3, True)
+        gridQual.ClearRange(3, 1, 3, 1, True)
+        gridQual.ClearRange(3, 4, 3, 38, True)
         Dim RowCnt As Integer
         Dim dt As DataTable
         dt = ExecuteResultQuery("select * from tbl_Lecturer_qualificationtypes where IDnumber = '" & safesql(gEducatorID) & "'")
@@ -200,6 +200,7 @@ Public Class frmQualifications1
             End If
         End If
 
+        frmEducatorData.EducatorDetails.Text = gEducatorID
         frmEducatorData.Show()
         setStatus()
         Me.Close()
