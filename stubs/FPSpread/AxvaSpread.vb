@@ -7,6 +7,7 @@
 '   check <cols> <rows>               check cells (Value "1" / "0", ButtonClicked)
 '   list <cols> <rows> <a|b|c>        list cells (Value is the index, Text the item)
 '   text <cols> <rows> <a|b|c>        fixed, locked text, given in order across the range
+'   date <cols> <rows>                date cells (shown as YYYY/MM/DD, Value gives MMDDYYYY digits)
 ' where <cols> and <rows> are numbers, ranges (4-7) or lists of both (5,11,15).
 ' Printing goes through System.Drawing.Printing to the default printer.
 Imports System.ComponentModel
@@ -45,6 +46,7 @@ Namespace AxFPSpread
             Text
             Check
             List
+            [Date]
         End Enum
 
         Friend ReadOnly Sheet As New DataGridView
@@ -123,6 +125,7 @@ Namespace AxFPSpread
                         If Not InSheet(c, r) Then Continue For
                         Select Case parts(0)
                             Case "check" : kinds(c, r) = CellKind.Check
+                            Case "date" : kinds(c, r) = CellKind.Date
                             Case "list" : kinds(c, r) = CellKind.List : items(c, r) = New List(Of String)(names)
                             Case "text"
                                 If n < names.Length Then values(c, r) = names(n)
@@ -225,7 +228,13 @@ Namespace AxFPSpread
 
         Public Property Value As String
             Get
-                Return CellValue(Col, Row)
+                Dim v As String = CellValue(Col, Row)
+                Dim d As Date
+                If InSheet(Col, Row) AndAlso kinds(Col, Row) = CellKind.Date AndAlso
+                    Date.TryParseExact(v, "yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, d) Then
+                    Return d.ToString("MMddyyyy")
+                End If
+                Return v
             End Get
             Set(v As String)
                 SetText(Col, Row, v)

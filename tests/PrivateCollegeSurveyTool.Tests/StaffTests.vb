@@ -77,7 +77,7 @@ Public Class StaffTests
         Enter(add, "800115 5009 087")
         Assert.True(Visible("frmEducatorData"))
         Assert.Equal("8001155009087", gEducatorID)
-        Assert.Equal({"8001155009087", "1980/01/15"}, Cells(Forms.frmEducatorData.grid, 2, 9, 3, 11))
+        Assert.Equal({"8001155009087", "01151980"}, Cells(Forms.frmEducatorData.grid, 2, 9, 3, 11))
         CloseAll()
     End Sub
 
@@ -192,8 +192,8 @@ Public Class StaffTests
         Dim insert As String = "insert into tbl_Personnel(CollegeEmisNumber, CampusEmisNumber, IDNumber, CitizenStatusCD, Nationality, DateOfBirth) values(500, 1, ?, ?, ?, ?)"
         ExecuteNonResultQuery(insert, "P900", 2, "Lesotho", 1151980)
         ExecuteNonResultQuery(insert, "7505125009083", 1, "", 12251975)
-        Assert.Equal({"", "P900", "1980/01/15", "Lesotho", "2"}, Cells(OpenDetails("P900"), 2, 9, 7, 9, 3, 11, 11, 10, 12, 7))
-        Assert.Equal({"7505125009083", "", "1975/12/25"}, Cells(OpenDetails("7505125009083"), 2, 9, 7, 9, 3, 11))
+        Assert.Equal({"", "P900", "01151980", "Lesotho", "2"}, Cells(OpenDetails("P900"), 2, 9, 7, 9, 3, 11, 11, 10, 12, 7))
+        Assert.Equal({"7505125009083", "", "12251975"}, Cells(OpenDetails("7505125009083"), 2, 9, 7, 9, 3, 11))
         Assert.Equal({"P901", ""}, Cells(OpenDetails("P901"), 2, 9, 3, 11))
         CloseAll()
     End Sub
@@ -206,13 +206,13 @@ Public Class StaffTests
         Assert.Equal(Color.Yellow, Forms.frmEducatorData.cmdSave.BackColor)
         Assert.Equal("", SaveDetails())
         Assert.NotEqual(Color.Yellow, Forms.frmEducatorData.cmdSave.BackColor)
-        Dim query As String = "select CampusEmisNumber, StaffCategoryCD, Title, Initials, Surname, GenderCD, CitizenStatusCD, Nationality, RaceCD, DisabilityCD, DisabilityOther, ProfBody, ProfBodyName, SurveyYear from tbl_Personnel"
-        Assert.Equal({"1 3 Mr AB Smith 1 1  2 1  1 SACE 2021"}, Saved(query))
+        Dim query As String = "select CampusEmisNumber, StaffCategoryCD, Title, Initials, Surname, GenderCD, CitizenStatusCD, Nationality, RaceCD, DisabilityCD, DisabilityOther, ProfBody, ProfBodyName, SurveyYear, DateOfBirth from tbl_Personnel"
+        Assert.Equal({"1 3 Mr AB Smith 1 1  2 1  1 SACE 2021 1151980"}, Saved(query))
         grid = OpenDetails("8001155009087")
         Assert.Equal({"Smith", "3", "SACE"}, Cells(grid, 7, 5, 12, 3, 9, 15))
         Fill(grid, (7, 5, "Smyth"), (12, 12, "6"), (3, 13, "Deaf"), (12, 14, "2"))
         Assert.Equal("", SaveDetails())
-        Assert.Equal({"1 3 Mr AB Smyth 1 1  2 6 Deaf 2  2021"}, Saved(query))
+        Assert.Equal({"1 3 Mr AB Smyth 1 1  2 6 Deaf 2  2021 1151980"}, Saved(query))
         CloseAll()
     End Sub
 
