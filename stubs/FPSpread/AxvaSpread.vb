@@ -198,7 +198,7 @@ Namespace AxFPSpread
                         combo.Items.AddRange(items(c, r).ToArray())
                         Replace(c, r, combo)
                 End Select
-                Sheet.Rows(r - 1).Cells(c - 1).ReadOnly = locked(c, r) OrElse kinds(c, r) = CellKind.Check
+                Sheet.Rows(r - 1).Cells(c - 1).ReadOnly = locked(c, r) OrElse kinds(c, r) <> CellKind.Text
             End If
             Dim cell As DataGridViewCell = Sheet.Rows(r - 1).Cells(c - 1)
             Select Case kinds(c, r)
@@ -296,7 +296,7 @@ Namespace AxFPSpread
                 EnsureLayout()
                 If Not InSheet(Col, Row) Then Return
                 locked(Col, Row) = v
-                Sheet.Rows(Row - 1).Cells(Col - 1).ReadOnly = v OrElse kinds(Col, Row) = CellKind.Check
+                Sheet.Rows(Row - 1).Cells(Col - 1).ReadOnly = v OrElse kinds(Col, Row) <> CellKind.Text
             End Set
         End Property
 
@@ -356,20 +356,31 @@ Namespace AxFPSpread
                 values(c, r) = If(values(c, r) = "1", "0", "1")
                 ShowCell(c, r)
                 RaiseEvent ButtonClicked(Me, New _DSpreadEvents_ButtonClickedEvent())
+            ElseIf kinds(c, r) = CellKind.List AndAlso Not locked(c, r) Then
+                ' List cells are read-only in the sheet (its own list editing fails on Mono): a
+                ' menu of the items drops down under the cell instead.
+                Dim menu As New ContextMenuStrip()
+                For i As Integer = 0 To items(c, r).Count - 1
+                    Dim index As Integer = i
+                    menu.Items.Add(items(c, r)(i), Nothing, Sub() Pick(c, r, index))
+                Next
+                Dim box As Rectangle = Sheet.GetCellDisplayRectangle(c - 1, r - 1, False)
+                menu.Show(Sheet, box.Left, box.Bottom)
             End If
+        End Sub
+
+        Private Sub Pick(c As Integer, r As Integer, index As Integer)
+            SetText(c, r, index)
+            RaiseEvent EditChange(Me, New _DSpreadEvents_EditChangeEvent())
+            RaiseEvent Change(Me, New _DSpreadEvents_ChangeEvent())
         End Sub
 
         Private Sub SheetValueChanged(sender As Object, e As DataGridViewCellEventArgs)
             If painting OrElse e.ColumnIndex < 0 OrElse e.RowIndex < 0 Then Return
             Dim c As Integer = e.ColumnIndex + 1, r As Integer = e.RowIndex + 1
             Dim v As Object = Sheet.Rows(e.RowIndex).Cells(e.ColumnIndex).Value
-            Select Case kinds(c, r)
-                Case CellKind.Check : Return
-                Case CellKind.List
-                    values(c, r) = If(v Is Nothing, "", items(c, r).IndexOf(v.ToString).ToString)
-                    RaiseEvent EditChange(Me, New _DSpreadEvents_EditChangeEvent())
-                Case Else : values(c, r) = If(v Is Nothing, "", v.ToString)
-            End Select
+            If kinds(c, r) <> CellKind.Text Then Return
+            values(c, r) = If(v Is Nothing, "", v.ToString)
             RaiseEvent Change(Me, New _DSpreadEvents_ChangeEvent())
         End Sub
 
@@ -381,14 +392,17 @@ Namespace AxFPSpread
 
         Private Sub EditorTextChanged(sender As Object, e As EventArgs)
             If painting OrElse Not Sheet.IsCurrentCellInEditMode Then Return
-            If kinds(ActiveCol, ActiveRow) = CellKind.List Then
-                Sheet.CommitEdit(DataGridViewDataErrorContexts.Commit)
-            Else
-                RaiseEvent EditChange(Me, New _DSpreadEvents_EditChangeEvent())
-            End If
+            RaiseEvent EditChange(Me, New _DSpreadEvents_EditChangeEvent())
         End Sub
 
         Private Sub SheetKeyDown(sender As Object, e As KeyEventArgs)
+            ' A letter in a list cell picks the first item that starts with it.
+            If Sheet.CurrentCell IsNot Nothing AndAlso kinds(ActiveCol, ActiveRow) = CellKind.List AndAlso e.KeyCode >= Keys.A AndAlso e.KeyCode <= Keys.Z Then
+                Dim i As Integer = items(ActiveCol, ActiveRow).FindIndex(Function(item) item.StartsWith(ChrW(e.KeyCode), StringComparison.OrdinalIgnoreCase))
+                If i >= 0 AndAlso Not locked(ActiveCol, ActiveRow) Then Pick(ActiveCol, ActiveRow, i)
+                e.Handled = True
+                e.SuppressKeyPress = True
+            End If
             If (e.KeyCode = Keys.Enter OrElse e.KeyCode = Keys.Tab) AndAlso (ActiveCol = cols OrElse ActiveRow = rows) Then
                 RaiseEvent Advance(Me, New _DSpreadEvents_AdvanceEvent())
             End If
