@@ -226,7 +226,7 @@ Namespace AxFPSpread
             Return If(values(c, r), "")
         End Function
 
-        Public Property Value As String
+        Public ReadOnly Property Value As String
             Get
                 Dim v As String = CellValue(Col, Row)
                 Dim d As Date
@@ -236,18 +236,12 @@ Namespace AxFPSpread
                 End If
                 Return v
             End Get
-            Set(v As String)
-                SetText(Col, Row, v)
-            End Set
         End Property
 
-        Public Shadows Property Text As String
+        Public Shadows ReadOnly Property Text As String
             Get
                 Return CellText(Col, Row)
             End Get
-            Set(v As String)
-                SetText(Col, Row, v)
-            End Set
         End Property
 
         Private Function CellText(c As Integer, r As Integer) As String
