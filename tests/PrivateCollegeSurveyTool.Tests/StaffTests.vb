@@ -171,16 +171,8 @@ Public Class StaffTests
     Public Sub PrintStaffListPrintsTheNamesAndIDs()
         NewDatabase()
         AddStaff("P424242", "Printwell")
-        Dim folder As String = Environment.GetEnvironmentVariable("HOME") & "/PDF"
-        Dim before = IO.Directory.GetFiles(folder)
         Forms.frmSelectEducator.Show()
-        Forms.frmSelectEducator.cmdPrint.PerformClick()
-        Dim text As String = ""
-        For i = 1 To 60
-            Threading.Thread.Sleep(500)
-            text = String.Concat(IO.Directory.GetFiles(folder).Except(before).Select(Function(pdf) Process.Start(New ProcessStartInfo("pdftotext", "'" & pdf & "' -") With {.UseShellExecute = False, .RedirectStandardOutput = True}).StandardOutput.ReadToEnd()))
-            If text.Contains("Printwell") Then Exit For
-        Next
+        Dim text As String = PrintedText(Sub() Forms.frmSelectEducator.cmdPrint.PerformClick(), "Printwell")
         Assert.Contains("Private College Test College: 500", text)
         Assert.Contains("P424242", text)
         CloseAll()

@@ -75,6 +75,29 @@ Friend Module Ui
     End Function
 
     ''' <summary>
+    ''' Runs the printing action and returns the text of the new PDF that the CUPS PDF queue leaves
+    ''' in ~/PDF (README, "Printing"; the folder is made by the first PDF), once it holds the
+    ''' expected text or after 20 seconds.
+    ''' </summary>
+    Friend Function PrintedText(print As Action, expected As String) As String
+        Dim folder As String = IO.Path.Combine(Environment.GetEnvironmentVariable("HOME"), "PDF")
+        Dim before As String() = If(IO.Directory.Exists(folder), IO.Directory.GetFiles(folder, "*.pdf"), New String() {})
+        print()
+        Dim text As String = ""
+        For waited As Integer = 1 To 100
+            Threading.Thread.Sleep(200)
+            If Not IO.Directory.Exists(folder) Then Continue For
+            For Each pdf As String In IO.Directory.GetFiles(folder, "*.pdf").Except(before)
+                Dim reader As Process = Process.Start(New ProcessStartInfo("pdftotext", """" & pdf & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
+                text = reader.StandardOutput.ReadToEnd()
+                reader.WaitForExit()
+                If text.Contains(expected) Then Return text
+            Next
+        Next
+        Return text
+    End Function
+
+    ''' <summary>
     ''' Closes every open screen without ending the program; the events pumped after it also take
     ''' up the quit message that a test's Application.Exit leaves behind.
     ''' </summary>
