@@ -68,11 +68,11 @@ Public Class frmAnnexure3
             SetCellBackground(grid, 5, 28, Color.Lime) 'col,row
         End If
 
-        ' The delete below removes only this page's codes above 120, so rows saved by earlier
-        ' pages (codes up to 120) are kept. Each save rewrites this page in full.
+        ' The delete below removes only this page's codes, 121 to 169, so rows saved by the other
+        ' pages are kept. Each save rewrites this page in full.
         Dim cnt As Int32 = 0
         'Clear data from table for the school
-        ExecuteNonResultQuery("Delete * from tbl_AnnexureA where CollegeEmisNumber = " & gCollegeEMIS & " and CampusEmisnumber = " & gCampusEMIS & " and SurveyYear = " & gYear & " and CountryCD > 120")
+        ExecuteNonResultQuery("Delete * from tbl_AnnexureA where CollegeEmisNumber = " & gCollegeEMIS & " and CampusEmisnumber = " & gCampusEMIS & " and SurveyYear = " & gYear & " and CountryCD > 120 and CountryCD < 170")
         Dim NameCountry As String = ""
         Dim NumStud As String = ""
         Dim CountryCD1 As Integer = 0

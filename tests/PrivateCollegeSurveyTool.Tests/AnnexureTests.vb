@@ -71,6 +71,23 @@ Public Class AnnexureTests
     End Sub
 
     <Fact>
+    Public Sub Page3SaveKeepsPage4sRows()
+        NewDatabase()
+        ExecuteNonResultQuery("insert into tbl_StudentEnrolment(CollegeEmisNumber, CampusEmisNumber, GenderCD, SurveyYear, Quantity) values(500, 1, 1, 2021, 60)")
+        ExecuteNonResultQuery("insert into tbl_StudentEnrolmentInternational(CollegeEmisNumber, CampusEmisNumber, GenderCD, SurveyYear, Quantity) values(500, 1, 1, 2021, 6)")
+        For Each c In {(167, 60), (181, 4)}
+            ExecuteNonResultQuery(AnnexureInsert, c.Item1, c.Item2)
+        Next
+        Dim form = Forms.frmAnnexure3
+        form.Show()
+        ' The running total that an edit gives counts the pages up to this one: 60 + 6.
+        Type(form.grid, 2, 4, "6")
+        Assert.Empty(Answer(Sub() form.cmdSave.PerformClick()))
+        Assert.Equal({"121 6", "167 60", "181 4"}, Saved("select CountryCD, Quantity from tbl_AnnexureA order by CountryCD"))
+        CloseAll()
+    End Sub
+
+    <Fact>
     Public Sub Page4SavesOnlyWhenSouthAfricansAndTheTotalMatchTables22And23()
         NewDatabase()
         ExecuteNonResultQuery("insert into tbl_StudentEnrolment(CollegeEmisNumber, CampusEmisNumber, GenderCD, SurveyYear, Quantity) values(500, 1, 1, 2021, 60)")

@@ -27,6 +27,17 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub AnErrorNoCodeCatchesIsShownAndEndsTheProgramOnlyWhenTheUserAborts()
+        Dim app As New PrivateCollegeSurveyTool.My.MyApplication()
+        Dim raise = GetType(ApplicationServices.WindowsFormsApplicationBase).GetMethod("OnUnhandledException", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        For Each choice As String In {"Ignore", "Abort"}
+            Dim e As New ApplicationServices.UnhandledExceptionEventArgs(True, New InvalidCastException("Conversion failed"))
+            Assert.Single(Answer(Sub() raise.Invoke(app, {e}), choice))
+            Assert.Equal(choice = "Abort", e.ExitApplication)
+        Next
+    End Sub
+
+    <Fact>
     Public Sub AddCollegeChecksItsInputThenOpensTheSiteList()
         NewDatabase()
         gCollegeEMIS = 0

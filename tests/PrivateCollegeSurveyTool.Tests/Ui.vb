@@ -49,8 +49,9 @@ Friend Module Ui
     End Function
 
     ''' <summary>
-    ''' Runs the action, answering each message box it shows with the next answer ("OK", "Yes",
-    ''' "No"; OK once they run out), and returns the boxes' texts in order.
+    ''' Runs the action, answering each message box or error dialog it shows with the next answer
+    ''' ("OK", "Yes", "No", "Ignore", "Abort"; OK once they run out), and returns the boxes' texts
+    ''' (an error dialog's title) in order.
     ''' </summary>
     Friend Function Answer(action As Action, ParamArray answers() As String) As List(Of String)
         Dim texts As New List(Of String)
@@ -58,8 +59,13 @@ Friend Module Ui
         AddHandler timer.Tick,
             Sub()
                 For Each f As Form In Application.OpenForms
-                    If f.GetType().Name <> "MessageBoxForm" Then Continue For
-                    texts.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
+                    If TypeOf f Is ThreadExceptionDialog Then
+                        texts.Add(f.Text)
+                    ElseIf f.GetType().Name = "MessageBoxForm" Then
+                        texts.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
+                    Else
+                        Continue For
+                    End If
                     Dim wanted As String = If(texts.Count <= answers.Length, answers(texts.Count - 1), "OK")
                     f.Controls.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = wanted).PerformClick()
                     Return
