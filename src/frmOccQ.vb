@@ -295,7 +295,7 @@ emptyrow:
         For i = 3 To 180
             grid.Row = i
             grid.Col = 6
-            ' CInt throws if a total cell holds non-numeric text.
+            ' The total cells are number cells (digits only), so CInt converts each one.
             If grid.Value.ToString.Trim <> "" Then sum += CInt(grid.Value.ToString)
         Next
 

@@ -154,7 +154,7 @@ Public Class frmStudentRegistration2
                 grid.Col = row
                 grid.Row = col
                 value = grid.Value.ToString
-                ' A cell that CInt cannot convert throws when the insert is built.
+                ' The cells are number cells (digits only), so CInt converts each one in the insert.
                 If value = "" Or value = "0" Then
                     Continue For
                 End If

@@ -146,8 +146,7 @@ Public Class frmStudentRegistration3
                 ' Blank and zero cells are not stored, so a saved zero reloads as an empty cell.
                 If sCell = "" Or sCell = "0" Then
                 Else
-                    ' CInt throws if the cell holds text that is not a whole number. By then the
-                    ' delete above has already run.
+                    ' The cells are number cells (digits only), so CInt converts each one.
                     ExecuteNonResultQuery("Insert into tbl_StudentPopulationGroupOcc(CollegeEmisNumber,CampusEmisnumber,OrganisingFieldCD,RaceCD,GenderCD,OccLevel,SurveyYear,Quantity)VALUES(" & gCollegeEMIS & "," & gCampusEMIS & "," & CStr(iOrgCode) & "," & CStr(iRace) & "," & CStr(iGender) & ", 5," & gYear & "," & CStr(CInt(sCell)) & ")")
                 End If
 

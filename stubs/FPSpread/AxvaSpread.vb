@@ -7,7 +7,8 @@
 '   check <cols> <rows>               check cells (Value "1" / "0", ButtonClicked)
 '   list <cols> <rows> <a|b|c>        list cells (Value is the index, Text the item)
 '   text <cols> <rows> <a|b|c>        fixed, locked text, given in order across the range
-'   date <cols> <rows>                date cells (shown as YYYY/MM/DD, Value gives MMDDYYYY digits)
+'   date <cols> <rows>                date cells (typed and shown as YYYY/MM/DD, Value gives MMDDYYYY digits)
+'   number <cols> <rows>              number cells (digits only, as the Spread's integer cells)
 ' where <cols> and <rows> are numbers, ranges (4-7) or lists of both (5,11,15).
 ' Printing goes through System.Drawing.Printing to the default printer.
 Imports System.ComponentModel
@@ -47,6 +48,7 @@ Namespace AxFPSpread
             Check
             List
             [Date]
+            Number
         End Enum
 
         Friend ReadOnly Sheet As New DataGridView
@@ -90,6 +92,7 @@ Namespace AxFPSpread
             AddHandler Sheet.CellValueChanged, AddressOf SheetValueChanged
             AddHandler Sheet.EditingControlShowing, AddressOf SheetEditing
             AddHandler Sheet.KeyDown, AddressOf SheetKeyDown
+            AddHandler Sheet.CellPainting, AddressOf SheetCellPainting
         End Sub
 
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit
@@ -126,6 +129,7 @@ Namespace AxFPSpread
                         Select Case parts(0)
                             Case "check" : kinds(c, r) = CellKind.Check
                             Case "date" : kinds(c, r) = CellKind.Date
+                            Case "number" : kinds(c, r) = CellKind.Number
                             Case "list" : kinds(c, r) = CellKind.List : items(c, r) = New List(Of String)(names)
                             Case "text"
                                 If n < names.Length Then values(c, r) = names(n)
@@ -198,7 +202,8 @@ Namespace AxFPSpread
                         combo.Items.AddRange(items(c, r).ToArray())
                         Replace(c, r, combo)
                 End Select
-                Sheet.Rows(r - 1).Cells(c - 1).ReadOnly = locked(c, r) OrElse kinds(c, r) <> CellKind.Text
+                Sheet.Rows(r - 1).Cells(c - 1).ReadOnly = locked(c, r) OrElse Not Typed(c, r)
+                If kinds(c, r) = CellKind.Number Then CType(Sheet.Rows(r - 1).Cells(c - 1), DataGridViewTextBoxCell).MaxInputLength = 9
             End If
             Dim cell As DataGridViewCell = Sheet.Rows(r - 1).Cells(c - 1)
             Select Case kinds(c, r)
@@ -208,6 +213,11 @@ Namespace AxFPSpread
             End Select
             painting = False
         End Sub
+        ''' <summary>Whether the user types into the cell (text, number and date cells).</summary>
+        Private Function Typed(c As Integer, r As Integer) As Boolean
+            Return kinds(c, r) <> CellKind.Check AndAlso kinds(c, r) <> CellKind.List
+        End Function
+
         ''' <summary>Puts a cell of another kind in place (assigning Cells(i) inserts on Mono).</summary>
         Private Sub Replace(c As Integer, r As Integer, cell As DataGridViewCell)
             Sheet.Rows(r - 1).Cells.RemoveAt(c - 1)
@@ -221,7 +231,7 @@ Namespace AxFPSpread
             If Not InSheet(c, r) Then Return ""
             If Sheet.IsCurrentCellInEditMode AndAlso Sheet.CurrentCell.ColumnIndex = c - 1 AndAlso Sheet.CurrentCell.RowIndex = r - 1 Then
                 Sheet.CommitEdit(DataGridViewDataErrorContexts.Commit)
-                If kinds(c, r) = CellKind.Text AndAlso Sheet.EditingControl IsNot Nothing Then values(c, r) = Sheet.EditingControl.Text
+                If Typed(c, r) AndAlso Sheet.EditingControl IsNot Nothing Then values(c, r) = Sheet.EditingControl.Text
             End If
             Return If(values(c, r), "")
         End Function
@@ -290,7 +300,7 @@ Namespace AxFPSpread
                 EnsureLayout()
                 If Not InSheet(Col, Row) Then Return
                 locked(Col, Row) = v
-                Sheet.Rows(Row - 1).Cells(Col - 1).ReadOnly = v OrElse kinds(Col, Row) <> CellKind.Text
+                Sheet.Rows(Row - 1).Cells(Col - 1).ReadOnly = v OrElse Not Typed(Col, Row)
             End Set
         End Property
 
@@ -345,6 +355,7 @@ Namespace AxFPSpread
 #Region "User input"
         Private Sub CellClicked(c As Integer, r As Integer)
             Sheet.CurrentCell = Sheet.Rows(r - 1).Cells(c - 1)
+            Sheet.Focus()
             RaiseEvent ClickEvent(Me, New _DSpreadEvents_ClickEvent())
             If kinds(c, r) = CellKind.Check AndAlso Not locked(c, r) Then
                 values(c, r) = If(values(c, r) = "1", "0", "1")
@@ -373,7 +384,7 @@ Namespace AxFPSpread
             If painting OrElse e.ColumnIndex < 0 OrElse e.RowIndex < 0 Then Return
             Dim c As Integer = e.ColumnIndex + 1, r As Integer = e.RowIndex + 1
             Dim v As Object = Sheet.Rows(e.RowIndex).Cells(e.ColumnIndex).Value
-            If kinds(c, r) <> CellKind.Text Then Return
+            If Not Typed(c, r) Then Return
             values(c, r) = If(v Is Nothing, "", v.ToString)
             RaiseEvent Change(Me, New _DSpreadEvents_ChangeEvent())
         End Sub
@@ -382,6 +393,15 @@ Namespace AxFPSpread
             If e.Control Is Nothing Then Return
             RemoveHandler e.Control.TextChanged, AddressOf EditorTextChanged
             AddHandler e.Control.TextChanged, AddressOf EditorTextChanged
+            RemoveHandler e.Control.KeyPress, AddressOf EditorKeyPress
+            AddHandler e.Control.KeyPress, AddressOf EditorKeyPress
+        End Sub
+
+        ''' <summary>Number cells take digits only, date cells digits and "/".</summary>
+        Private Sub EditorKeyPress(sender As Object, e As KeyPressEventArgs)
+            Dim kind As CellKind = kinds(ActiveCol, ActiveRow)
+            If Char.IsControl(e.KeyChar) OrElse (e.KeyChar >= "0"c AndAlso e.KeyChar <= "9"c) Then Return
+            e.Handled = kind = CellKind.Number OrElse (kind = CellKind.Date AndAlso e.KeyChar <> "/"c)
         End Sub
 
         Private Sub EditorTextChanged(sender As Object, e As EventArgs)
@@ -400,6 +420,17 @@ Namespace AxFPSpread
             If (e.KeyCode = Keys.Enter OrElse e.KeyCode = Keys.Tab) AndAlso (ActiveCol = cols OrElse ActiveRow = rows) Then
                 RaiseEvent Advance(Me, New _DSpreadEvents_AdvanceEvent())
             End If
+        End Sub
+
+        ''' <summary>Draws a text with "&" as it is (Mono's grid draws it as a mnemonic).</summary>
+        Private Sub SheetCellPainting(sender As Object, e As DataGridViewCellPaintingEventArgs)
+            Dim s As String = TryCast(e.FormattedValue, String)
+            If e.RowIndex < 0 OrElse e.ColumnIndex < 0 OrElse s Is Nothing OrElse Not s.Contains("&") Then Return
+            e.Paint(e.ClipBounds, e.PaintParts And Not DataGridViewPaintParts.ContentForeground)
+            Dim selected As Boolean = (e.State And DataGridViewElementStates.Selected) <> 0
+            TextRenderer.DrawText(e.Graphics, s, e.CellStyle.Font, e.CellBounds, If(selected, e.CellStyle.SelectionForeColor, e.CellStyle.ForeColor),
+                                  TextFormatFlags.NoPrefix Or TextFormatFlags.VerticalCenter Or TextFormatFlags.EndEllipsis)
+            e.Handled = True
         End Sub
 #End Region
 
