@@ -31,7 +31,6 @@ Public Class frmSiteMenu
         SaveSites()  'traps all errors and and saves data
         'reset cursor to default
         Cursor = Cursors.Default
-        cmdSave.BackColor = cmdExit.BackColor
         ' Saving reloads the grid, so any earlier selection is dropped. The user must click a site
         ' again before entering its data.
         gCampusEMIS = 0
@@ -139,6 +138,8 @@ Public Class frmSiteMenu
 
         Next
 
+        ' Only a save that reaches the end clears the unsaved mark; a refused row leaves it.
+        cmdSave.BackColor = cmdExit.BackColor
         GetSites()  'retrieves any existing information from general college information table
 
     End Sub
@@ -262,7 +263,7 @@ Public Class frmSiteMenu
         Dim gridRowId As Integer = 0
 
         ' A yellow Save button is the form's only record of unsaved grid edits. Advance,
-        ' EditChange and cmdRemove set it, and cmdSave_Click clears it by copying the Exit
+        ' EditChange and cmdRemove set it, and a completed SaveSites clears it by copying the Exit
         ' button's colour.
         If cmdSave.BackColor = Color.Yellow Then
             If Not ShowQuestion("You have NOT saved your data" & vbCrLf & "Are you sure you want to continue without saving?", "Data has NOT been Saved") Then
@@ -451,10 +452,12 @@ Public Class frmSiteMenu
         If prov = "" Then
             vmessage = "You have a site without a province indicator. Please indicate the province before saving."
             ShowMessage(vmessage, "User Message")
-        ElseIf num = "" Then
+        ElseIf num = "" Or num = "0" Then
             vmessage = "Please enter a UNIQUE site number for each site."
             ShowMessage(vmessage, "User Message")
-
+        ElseIf name = "" Then
+            vmessage = "You have a site without a name. Please enter the site name before saving."
+            ShowMessage(vmessage, "User Message")
         End If
     End Sub
 

@@ -34,7 +34,7 @@ Public Class frmAddCollege
 
         Me.Cursor = Cursors.WaitCursor
 
-        If txtCollegeEMIS.Text = "" Or txtCollegeName.Text = "" Then
+        If txtCollegeEMIS.Text = "" Or Trim(txtCollegeName.Text) = "" Then
             ShowMessage("You must enter both EMIS number and the Name of your college before you can continue.", "User Message")
             Me.Cursor = Cursors.Default
         Else

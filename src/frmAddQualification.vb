@@ -75,7 +75,7 @@ Public Class frmAddQualification
 
         'insert data
         AddQualification("insert into lst_qualifications(NQFField,NQFId,QualificationTitle,NQFLevel)VALUES(" & CInt(strField.Substring(0, 2)) & _
-                         "," & strNQFID & ",'" & safesql(strTitle) & "','" & strLevel & "')")
+                         "," & strNQFID & ",?,?)", strTitle, strLevel)
         Me.Close()
     End Sub
 
@@ -83,8 +83,8 @@ Public Class frmAddQualification
         ShowMessage(cboField.Text, "User Message")
     End Sub
 
-    Private Sub AddQualification(str As String)
-        ExecuteNonResultQuery(str)
+    Private Sub AddQualification(str As String, ParamArray values() As Object)
+        ExecuteNonResultQuery(str, values)
     End Sub
 
     ''' <summary>

@@ -181,9 +181,9 @@ Public Class frmAnnexure4
             strValue = grid.Text.Trim
             If strValue <> "" Then totalval += CInt(strValue)
         Next
-        ' If TotalNationals is empty, CInt throws, and the total cell keeps its previous value.
+        ' An empty TotalNationals (no rows at 180 or below) counts as 0.
         Try
-            grid.SetText(5, 7, (CInt(TotalNationals) + totalval).ToString)
+            grid.SetText(5, 7, (Val(TotalNationals) + totalval).ToString)
         Catch ex As Exception
 
         End Try

@@ -32,9 +32,10 @@ Public Class frmDatabase
                     ShowError("The application has experienced an ERROR." & vbCrLf & _
                               "It failed to create a database file in " & DestinationDirectoryPath & ".Check the log file for details.", "Error Message")
 
-                    ' Rethrowing skips setting CurrentDatabase and opening frmAddCollege after
+                    ' Leaving here skips setting CurrentDatabase and opening frmAddCollege after
                     ' a failed copy.
-                    Throw
+                    Cursor = Cursors.Default
+                    Exit Sub
                 End Try
 
                 ' Set only after the copy succeeds, so it names the file just created.
@@ -44,6 +45,7 @@ Public Class frmDatabase
                 ShowError("The database name already exists. Please supply another name.", "Error Message")
                 txtDatabaseName.Clear()
                 txtDatabaseName.Focus()
+                Cursor = Cursors.Default
                 Exit Sub
             End If
 

@@ -130,13 +130,13 @@ Public Class frmEducatorData
         grid.Row = 13
         ROWDISABOTHER = grid.Value.ToString
 
-        If CInt(ROWDISABCD) = 6 And ROWDISABOTHER = "" Then
+        If Val(ROWDISABCD) = 6 And ROWDISABOTHER = "" Then
             ShowMessage("Please indicate the disability in question 4.12", "User Message")
             Exit Sub
         Else
             ' Code 6 needs the free-text disability. Any other code blanks that text so it is not
             ' stored.
-            If CInt(ROWDISABCD) <> 6 Then
+            If Val(ROWDISABCD) <> 6 Then
                 ROWDISABOTHER = ""
             End If
         End If
@@ -149,12 +149,12 @@ Public Class frmEducatorData
         grid.Row = 15
         ROWPROFBODYNAME = grid.Value.ToString
 
-        If CInt(ROWPROFBODY) = 1 And ROWPROFBODYNAME = "" Then
+        If Val(ROWPROFBODY) = 1 And ROWPROFBODYNAME = "" Then
             ShowMessage("Please indicate the professional body in question 4.14", "User Message")
             Exit Sub
         Else
             ' Code 1 needs the body's name. Any other code blanks it.
-            If CInt(ROWPROFBODY) <> 1 Then
+            If Val(ROWPROFBODY) <> 1 Then
                 ROWPROFBODYNAME = ""
             End If
         End If
@@ -182,7 +182,7 @@ Public Class frmEducatorData
                                    & "CitizenStatusCD = " & Val(rowCITSTATCD) & "," _
                                    & "Profbody = " & Val(ROWPROFBODY) & "," _
                                    & "ProfBodyName = '" & modDatabaseConnection.safesql(ROWPROFBODYNAME) & "'," _
-                                    & "SurveyYear = '" & gYear & "' where IDNumber = '" & modDatabaseConnection.safesql(gEducatorID) & "'")
+                                    & "SurveyYear = '" & gYear & "' where IDNumber = '" & modDatabaseConnection.safesql(gEducatorID) & "' and CollegeEMISNumber = " & gCollegeEMIS)
         Else
 
 

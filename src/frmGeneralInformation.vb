@@ -160,6 +160,7 @@ Public Class frmGeneralInformation
         Dim municipalArea As String = GetSpreadCellValue(grid, 8, 20) 'Municipal Area
         Dim Telephone As String = GetSpreadCellValue(grid, 8, 21) 'Telephone number
         Dim telephone2 As String = GetSpreadCellValue(grid, 8, 22) 'Telephone2 contact number
+        Dim Facsimile As String = GetSpreadCellValue(grid, 8, 23) 'Facsimile
         Dim Website As String = GetSpreadCellValue(grid, 6, 24) 'Website
         Dim Email As String = GetSpreadCellValue(grid, 6, 25) 'Email
         Dim Principal As String = GetSpreadCellValue(grid, 5, 26) 'Principal name
@@ -255,7 +256,7 @@ Public Class frmGeneralInformation
         safesql(Trim(postal_city)) & "', Postal_Code = '" & safesql(Trim(postal_code)) & "', Physical_Building = '" & _
         safesql(Trim(physical_Building)) & "', Physical_Street = '" & safesql(Trim(physical_street_number)) & " " & _
         safesql(Trim(physical_street)) & "', Physical_City = '" & safesql(Trim(physical_city)) & _
-        "', Physical_Code = '" & safesql(Trim(physical_code)) & "', Telephone2 = '" & safesql(Trim(telephone2)) & _
+        "', Physical_Code = '" & safesql(Trim(physical_code)) & "', Telephone2 = '" & safesql(Trim(telephone2)) & "', facsimile = '" & safesql(Trim(Facsimile)) & _
         "', Telephone3 = '" & safesql(Trim(Principaltlkn)) & "', Fax1 = '" & safesql(Trim(PrincipalFax)) & "', Cellphone1 = '" & _
         safesql(Trim(PrincipalFacsimile)) & "', Email1 = '" & safesql(Trim(PrincipalEmail)) & "', Cellphone = '" & safesql(Trim(PrincipalCell)) & _
         "', email = '" & safesql(Trim(Email)) & "', website = '" & safesql(Trim(Website)) & _
@@ -268,6 +269,8 @@ Public Class frmGeneralInformation
         CInt(PedogogicalCount) & ", Electricity = " & CInt(Electricity) & ", Internet = " & CInt(Internet) & _
         ", InternetCount = " & CInt(InternetCount) & ",SurveyYear = " & gYear & " where CollegeEmisNumber = " & gCollegeEMIS & _
         " and Campusnumber = " & gCampusEMIS)
+        ' Only a written page loses its unsaved mark; a refused one keeps it.
+        cmdSave.BackColor = cmdNext.BackColor
 
     End Sub
 
@@ -287,7 +290,7 @@ Public Class frmGeneralInformation
             If Not row("ProvinceCD").ToString() = "0" Then SetProvince(row("ProvinceCD").ToString())
             grid.SetText(8, 11, row("Physical_Building").ToString())
 
-            If Not IsDBNull(row("physical_street")) Then
+            If Not IsDBNull(row("physical_street")) AndAlso row("physical_street").ToString().Contains(" ") Then
 
                 ' Physical_Street is saved as number, one space, then street, so it is split at
                 ' the first space. Example: "12 Main Road" gives firstspace 2, length 12 and
@@ -348,7 +351,6 @@ Public Class frmGeneralInformation
         Cursor = Cursors.WaitCursor
         SaveGeneralInfo()
         Cursor = Cursors.Default
-        cmdSave.BackColor = cmdNext.BackColor
     End Sub
 
     Private Sub frmGeneralInformation_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load

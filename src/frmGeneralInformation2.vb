@@ -249,8 +249,8 @@ Public Class frmGeneralInformation2
         End If
 
         ' This accepts only values above 15.999999 and below 34.0. For example, 16.0 and 33.9
-        ' pass, while 34.0 fails.
-        If CDbl(GISLongitude) <= 15.999999 Or CDbl(GISLongitude) >= 34.0 Then
+        ' pass, while 34.0 and a text that is not a number fail.
+        If Not IsNumeric(GISLongitude) OrElse (CDbl(GISLongitude) <= 15.999999 Or CDbl(GISLongitude) >= 34.0) Then
             ShowMessage("Longitude value must be between 16 and 33.", "User Message")
             Exit Sub
 
@@ -258,7 +258,7 @@ Public Class frmGeneralInformation2
 
         ' This accepts values above -35.000001 and below -21.999999. For example, -35.0 and -22.0
         ' both pass.
-        If CDbl(GISLAtitude) <= -35.000001 Or CDbl(GISLAtitude) >= -21.999999 Then
+        If Not IsNumeric(GISLAtitude) OrElse (CDbl(GISLAtitude) <= -35.000001 Or CDbl(GISLAtitude) >= -21.999999) Then
             ShowMessage("Latitude value must be between -35 and -22.", "User Message")
             Exit Sub
         End If

@@ -193,9 +193,9 @@ Public Class frmGeneralInformationSite
             If latitude = "" Then ShowMessage("You need to enter the Latitude.", "User Message") : Exit Sub
 
             ' CDbl parses with the current culture, so the decimal separator typed must match the
-            ' machine's settings.
-            Dim longitudeValue As Double = CDbl(longitude)
-            Dim latitudeValue As Double = CDbl(latitude)
+            ' machine's settings. A text that is not a number gives 0, which the range checks refuse.
+            Dim longitudeValue As Double = If(IsNumeric(longitude), CDbl(longitude), 0)
+            Dim latitudeValue As Double = If(IsNumeric(latitude), CDbl(latitude), 0)
 
             ' Only values strictly above 15.999999 and strictly below 34.0 are accepted.
             If longitudeValue <= 15.999999 Or longitudeValue >= 34.0 Then ShowMessage("Longitude value must be between 16 and 33.", "User Message") : Exit Sub
@@ -210,7 +210,8 @@ Public Class frmGeneralInformationSite
             ' The street number and street name go into one column with a space between them.
             ' LoadGeneralInfo splits that column again at the first space.
             ExecuteNonResultQuery("UPDATE tbl_GeneralCollegeInformation set Provincecd = '" & provincecd & "', Collegetradename = '" & safesql(Trim(collegeTradeName)) & "', Postal_box = '" & safesql(Trim(pstl_box)) & "', Postal_bag = '" & safesql(Trim(pstl_bag)) & "', Postal_office = '" & safesql(Trim(pstl_postOffice)) & "', Postal_city = '" & safesql(Trim(pstl_city)) & "', Postal_Code = '" & safesql(Trim(pstl_code)) & "', Physical_Building = '" & safesql(Trim(part_building)) & "', Physical_Street = '" & safesql(Trim(part_number)) & " " & safesql(Trim(part_street)) & "', Physical_City = '" & safesql(Trim(part_city)) & "', Physical_Code = '" & safesql(Trim(part_code)) & "', MISYear = '" & gYear & "', GISLongitude = " & longitudeSql & ", GISlatitude = " & latitudeSql & ",SurveyYear = " & gYear & " where CollegeEmisNumber = " & gCollegeEMIS & " and Campusnumber = " & gCampusEMIS)
-
+            ' Only a written page loses its unsaved mark; a refused one keeps it.
+            cmdSave.BackColor = cmdNext.BackColor
         End If
 
 
@@ -228,7 +229,7 @@ Public Class frmGeneralInformationSite
 
             'physical address
             grid.SetText(8, 11, dr("Physical_Building").ToString)
-            If Not IsDBNull(dr.Item("physical_street")) Then
+            If Not IsDBNull(dr.Item("physical_street")) AndAlso dr("physical_street").ToString.Contains(" ") Then
                 ' This splits at the first space, so "12 Main Road" gives "12" and "Main Road". A
                 ' blank number was saved as " Main Road", which gives "" and "Main Road".
                 Dim lenNum As Integer = dr("physical_street").ToString.IndexOf(" ")                 'start of street name
@@ -263,7 +264,6 @@ Public Class frmGeneralInformationSite
         Me.Cursor = Cursors.WaitCursor
         SaveGeneralInfo()
         Me.Cursor = Cursors.Default
-        cmdSave.BackColor = cmdNext.BackColor
     End Sub
 
     Private Sub frmGeneralInformation_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing

@@ -8,6 +8,10 @@ Public Class frmOccQ
     ''' </summary>
     Dim rowNumber As Integer = 3
     Private rowCount As Integer = 0
+    ''' <summary>
+    ''' The height of a one-line row, read at the first load, so that reloads start from it.
+    ''' </summary>
+    Private lineHeight As Double = 0
 
     Private Sub cmdPrevious_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdPrevious.Click
         ' A yellow Save button marks unsaved changes. Every navigation handler checks it.
@@ -46,6 +50,11 @@ Public Class frmOccQ
         rowNumber = 3
         ' This clears columns 2 to 6 only, so the line numbers written by Enumerate stay.
         grid.ClearRange(2, 3, 6, 180, True)
+        ' Rows enlarged for long titles go back to one line, so a reload does not enlarge them again.
+        If lineHeight = 0 Then lineHeight = grid.get_RowHeight(3)
+        For r As Integer = 3 To 180
+            grid.set_RowHeight(r, lineHeight)
+        Next
 
         Dim reader As DataTable
         reader = ExecuteResultQuery("SELECT tbl_QualificationEnrolment.CollegeEMISnumber, tbl_QualificationEnrolment.CampusEMISnumber, tbl_QualificationEnrolment.SurveyYear, tbl_QualificationEnrolment.total,lst_Qualifications.NQFField, lst_Qualifications.NQFID, lst_Qualifications.QualificationTitle, lst_Qualifications.NQFLevel" & _
@@ -103,11 +112,12 @@ Public Class frmOccQ
             txtRow.Text = ""
         Else
             Try
-                ' The implicit conversion throws on non-numeric text. The text is left in place
-                ' after the message.
+                ' The implicit conversion throws on non-numeric text. The text is cleared after
+                ' the message, so Remove never reads it.
                 num = Trim(txtRow.Text)
             Catch ex As Exception
                 ShowMessage("Only numbers can be entered.", "User Message")
+                txtRow.Clear()
             End Try
         End If
     End Sub
@@ -166,9 +176,9 @@ Public Class frmOccQ
         For i = 3 To 180
             grid.Col = 2
             grid.Row = i
-            ' The scan stops at the first empty ID cell, so only rows above the first gap are
-            ' compared.
-            If grid.Value.ToString = "" Then Exit For
+            ' Empty ID cells are skipped, so rows below a gap left by a removed line are compared
+            ' too.
+            If grid.Value.ToString = "" Then Continue For
             If id = grid.Value.ToString Then
                 val = True
                 Exit For
@@ -192,6 +202,10 @@ Public Class frmOccQ
         ' The sum of column 6 must equal T31, the table 2.4 total (row 2.4.1); otherwise nothing
         ' is deleted or written.
         If T31 <> SumOfTotals() Then MessageBox.Show("The Sum of ENROLMENT TOTAL does not match the Total captured in Table 2.4 (2.4.1). " & vbNewLine & "THE DATA WILL NOT BE SAVED UNLESS THE TOTALS MATCH.", "WARNING!", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Warning) : Me.Cursor = Cursors.Default : Exit Sub
+        ' A qualification with no total stops the save before any stored row is deleted.
+        For i = 3 To 180
+            If GetSpreadCellValue(grid, 2, i) <> "" And GetSpreadCellValue(grid, 6, i).Trim = "" Then ShowMessage("Please enter Enrolment Total(s) before saving.", "User Message") : Me.Cursor = Cursors.Default : Return
+        Next
         ' Saving replaces every stored row for this campus and college, and then re-inserts what
         ' the grid holds.
         ExecuteNonResultQuery("DELETE * FROM tbl_QualificationEnrolment WHERE CampusEMISNumber = " & gCampusEMIS & " and CollegeEMISNumber = " & gCollegeEMIS)
@@ -251,11 +265,10 @@ emptyrow:
             grid.SetText(5, num + 2, "")
             grid.SetText(6, num + 2, "")
             txtRow.Clear()
-            ' The removal is written to the database straight away, under the same totals check as
-            ' Save.
-            SaveQualificationEnrolled()
-            ' The button stays marked as unsaved even after the removal was written.
+            ' The removal is marked unsaved, then written to the database straight away under the
+            ' same totals check as Save; a written removal clears the mark.
             cmdSave.BackColor = System.Drawing.Color.Yellow
+            SaveQualificationEnrolled()
         End If
     End Sub
 

@@ -72,6 +72,10 @@ Public Class frmQualifications1
 
         Next
 
+        ' Reloading shows what was actually stored. A save refused above keeps the ticks and the
+        ' unsaved mark.
+        GetLecturerQualifications()
+        cmdSave.BackColor = cmdStaffList.BackColor
     End Sub
     Private Sub GetLecturerQualifications()
         ' Column 3 is cleared before reloading so ticks removed in the database do not stay on
@@ -103,6 +107,9 @@ Public Class frmQualifications1
                 Case 23 To 32
                     RowCnt = CInt(drow.Item("qualificationCD").ToString) + 6
 
+                Case Else
+                    ' Codes 33 and up belong to page 2.
+                    Continue For
             End Select
             gridQual.SetText(3, RowCnt, "1")
             gridQual.Col = 2
@@ -126,18 +133,15 @@ Public Class frmQualifications1
         Me.Cursor = Cursors.Default
     End Sub
     Private Sub cmdSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSave.Click
-        ' Saving only happens when a change was flagged; afterwards the button takes the default
-        ' colour again.
+        ' Saving only happens when a change was flagged; a completed save gives the button the
+        ' default colour again.
         If Me.cmdSave.BackColor <> Color.Yellow Then
             Exit Sub
         End If
 
         Me.Cursor = Cursors.WaitCursor
         SaveLecturerQualifications()
-        ' Reloading shows what was actually stored.
-        GetLecturerQualifications()
         Me.Cursor = Cursors.Default
-        cmdSave.BackColor = cmdStaffList.BackColor
     End Sub
 
     Private Sub frmQualifications1_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing

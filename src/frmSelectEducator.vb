@@ -32,6 +32,8 @@ Public Class frmSelectEducator
             frmEducatorData.Show()
             setStatus()
             Me.Close()
+        Else
+            ShowMessage("A staff member with this ID number already exists.", "User Message")
         End If
     End Sub
 

@@ -119,6 +119,16 @@ Public Class AnnexureTests
         Assert.Equal({"121 8", "167 60", "184 2"}, Saved("select CountryCD, Quantity from tbl_AnnexureA order by CountryCD"))
         Assert.Equal({"2", "70"}, {Cell(form.grid, 2, 7), Cell(form.grid, 5, 7)})
         Assert.Equal(Color.Lime, CellColor(form.grid, 5, 7))
+
+        ' With no rows at 180 or below, the running total starts from 0.
+        NewDatabase()
+        ExecuteNonResultQuery("insert into tbl_StudentEnrolmentInternational(CollegeEmisNumber, CampusEmisNumber, GenderCD, SurveyYear, Quantity) values(500, 1, 1, 2021, 2)")
+        form = Forms.frmAnnexure4
+        form.Show()
+        Type(form.grid, 2, 7, "2")
+        Assert.Equal("2", Cell(form.grid, 5, 7))
+        Assert.Empty(Answer(Sub() form.cmdSave.PerformClick()))
+        Assert.Equal({"184 2"}, Saved("select CountryCD, Quantity from tbl_AnnexureA"))
         CloseAll()
     End Sub
 End Class

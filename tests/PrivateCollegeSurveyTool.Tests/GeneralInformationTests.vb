@@ -62,15 +62,16 @@ Public Class GeneralInformationTests
         Type(form.grid, 8, 12, "7")
         Type(form.grid, 8, 13, "Long Street")
         Type(form.grid, 6, 25, "info@hill.ac.za")
+        Type(form.grid, 8, 23, "031 555 0199")
         Type(form.grid, 15, 35, "1")
         Type(form.grid, 15, 36, "25")
         Type(form.grid, 15, 37, "2")
         Assert.Empty(Answer(Sub() form.cmdSave.PerformClick()))
         ' Internet answer 2 stores no count, whatever the cell holds.
-        Assert.Equal("Hill Trade 7 Long Street info@hill.ac.za 1 25 2 0 2021", Saved("Collegetradename, Physical_Street, email, PedagogicalComputer, PedagogicalCount, Internet, InternetCount, SurveyYear"))
+        Assert.Equal("Hill Trade 7 Long Street info@hill.ac.za 031 555 0199 1 25 2 0 2021", Saved("Collegetradename, Physical_Street, email, facsimile, PedagogicalComputer, PedagogicalCount, Internet, InternetCount, SurveyYear"))
         CloseAll()
         Forms.frmGeneralInformation.Show()
-        Assert.Equal("Hill Trade|7|Long Street|info@hill.ac.za|25|", Cells(Forms.frmGeneralInformation.grid, 6, 3, 8, 12, 8, 13, 6, 25, 15, 36, 15, 38))
+        Assert.Equal("Hill Trade|7|Long Street|info@hill.ac.za|031 555 0199|25|", Cells(Forms.frmGeneralInformation.grid, 6, 3, 8, 12, 8, 13, 6, 25, 8, 23, 15, 36, 15, 38))
         CloseAll()
     End Sub
 
@@ -95,6 +96,8 @@ Public Class GeneralInformationTests
         For Each s In steps
             Type(form.grid, s.Item1, s.Item2, s.Item3)
             Assert.Equal({s.Item4}, Answer(Sub() form.cmdSave.PerformClick()))
+            ' A refused save keeps the page marked unsaved.
+            Assert.Equal(Color.Yellow, form.cmdSave.BackColor)
         Next
         Assert.Equal("  0", Saved("Physical_City, Manager, MISSystem"))
         CloseAll()
@@ -171,6 +174,7 @@ Public Class GeneralInformationTests
                      (15, 11, "2", Q("1.29")),
                      (15, 12, "1", LongitudeRange),
                      (6, 20, "", "You need to enter the Longitude."),
+                     (6, 20, "East", LongitudeRange),
                      (6, 20, "34", LongitudeRange),
                      (6, 21, "", "You need to enter the Latitude."),
                      (6, 21, "-21.99", LongitudeRange),
@@ -215,6 +219,7 @@ Public Class GeneralInformationTests
                      (8, 14, "Durban", Address),
                      (14, 14, "4001", LongitudeRange),
                      (6, 22, "", "You need to enter the Longitude."),
+                     (6, 22, "East", LongitudeRange),
                      (6, 22, "33.99", LatitudeRange),
                      (6, 23, "", "You need to enter the Latitude."),
                      (6, 23, "-35.01", LatitudeRange),
@@ -223,6 +228,7 @@ Public Class GeneralInformationTests
         For Each s In steps
             Type(form.grid, s.Item1, s.Item2, s.Item3)
             Assert.Equal({s.Item4}, Answer(Sub() form.cmdSave.PerformClick()))
+            Assert.Equal(Color.Yellow, form.cmdSave.BackColor)
         Next
         Assert.Equal("  0", Saved("Physical_City, Physical_Street, GISLongitude"))
         CloseAll()

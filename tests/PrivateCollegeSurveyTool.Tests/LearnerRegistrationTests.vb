@@ -43,7 +43,8 @@ Public Class LearnerRegistrationTests
 
         Type(grid, 8, 5, "")
         Type(grid, 12, 4, "6")
-        Type(grid, 11, 15, "9")
+        ' A pasted count keeps only its digits.
+        Type(grid, 11, 15, "9 learners")
         Type(grid, 5, 9, "0")
         Dim save = Find(Of Button)(form, "cmdSave")
         save.PerformClick()

@@ -263,13 +263,19 @@ Public Class MenuAndRegistrationTests
         CloseAll()
         Forms.frmOccQ.Show()
         Assert.Equal({"12345", "15", ""}, {Cell(Forms.frmOccQ.grid, 2, 3), Cell(Forms.frmOccQ.grid, 6, 3), Cell(Forms.frmOccQ.grid, 2, 4)})
+        ' A blank total stops the save before the stored rows are touched.
+        Pick(1)
+        Type(Forms.frmOccQ.grid, 6, 3, "")
+        Type(Forms.frmOccQ.grid, 6, 4, "15")
+        Assert.Equal({"Please enter Enrolment Total(s) before saving."}, Answer(Sub() Forms.frmOccQ.cmdSave.PerformClick()))
+        Assert.Equal({"500 1 12345 15 2021"}, Saved("select * from tbl_QualificationEnrolment"))
         CloseAll()
     End Sub
 
     <Fact>
     Public Sub RemovingALineSavesAtOnceWhenTheTotalStillMatches()
         NewDatabase()
-        AddToList(3, 58000, "Bookkeeping", "Level 4")
+        AddToList(3, 58000, "Occupational Certificate: Bookkeeper, with payroll, tax and accounting practice", "Level 4")
         AddToList(6, 12345, "Welding", "Level 2")
         Registered(1, 1, 1, 10)
         ExecuteNonResultQuery("insert into tbl_QualificationEnrolment(CollegeEmisNumber, CampusEmisNumber, QualificationID, Total, SurveyYear) values(500, 1, 58000, 10, 2021)")
@@ -278,6 +284,7 @@ Public Class MenuAndRegistrationTests
         form.Show()
         Assert.Equal({"Please enter a valid number."}, Answer(Sub() form.cmdRemove.PerformClick()))
         Assert.Equal({"Only numbers can be entered."}, Answer(Sub() form.txtRow.Text = "x"))
+        Assert.Equal("", form.txtRow.Text)
         form.txtRow.Text = "05"
         Assert.Equal("", form.txtRow.Text)
         form.txtRow.Text = "3"
@@ -287,11 +294,17 @@ Public Class MenuAndRegistrationTests
         Assert.Empty(Answer(Sub() form.cmdRemove.PerformClick()))
         Assert.Equal({"500 1 58000 10 2021"}, Saved("select * from tbl_QualificationEnrolment"))
         Assert.Equal("", Cell(form.grid, 2, 4))
+        Assert.NotEqual(Color.Yellow, form.cmdSave.BackColor)
+        ' The reload leaves the long title's row twice as high as a one-line row, not four times.
+        Assert.Equal(2 * form.grid.get_RowHeight(5), form.grid.get_RowHeight(3))
         form.txtRow.Text = "1"
         Assert.Equal({Mismatch}, Answer(Sub() form.cmdRemove.PerformClick()))
         Assert.Equal("", Cell(form.grid, 2, 3))
         Assert.Equal(1, Rows("select * from tbl_QualificationEnrolment").Count)
         Assert.Equal(Color.Yellow, form.cmdSave.BackColor)
+        ' A qualification below the gap is still found as already entered.
+        Pick(0)
+        Assert.Equal({"You have already entered this qualification."}, Answer(Sub() Pick(0)))
         CloseAll()
     End Sub
 End Class

@@ -40,6 +40,8 @@ Public Class SiteMenuTests
         Dim noNumber As String = "Please enter a UNIQUE site number for each site."
         Dim cases = {(Number:="", Name:="North Campus", Province:="GP", Message:=noNumber),
                      (Number:="", Name:="", Province:="GP", Message:=noNumber),
+                     (Number:="0", Name:="North Campus", Province:="GP", Message:=noNumber),
+                     (Number:="7", Name:="", Province:="GP", Message:="You have a site without a name. Please enter the site name before saving."),
                      (Number:="7", Name:="North Campus", Province:="", Message:="You have a site without a province indicator. Please indicate the province before saving.")}
         For Each c In cases
             NewDatabase()
@@ -48,8 +50,11 @@ Public Class SiteMenuTests
             Type(form.gridSites, 2, 4, c.Number)
             Type(form.gridSites, 3, 4, c.Name)
             form.gridSites.SetText(4, 4, c.Province)
+            ' Typing marks the list unsaved, and a refused save keeps the mark.
+            Assert.Equal(c.Number & c.Name <> "", form.cmdSave.BackColor = Color.Yellow)
             Assert.Equal({c.Message}, Answer(Sub() form.cmdSave.PerformClick()))
             Assert.Equal(0, Rows("select * from tbl_GeneralCollegeInformation").Count)
+            Assert.Equal(c.Number & c.Name <> "", form.cmdSave.BackColor = Color.Yellow)
             CloseAll()
         Next
     End Sub

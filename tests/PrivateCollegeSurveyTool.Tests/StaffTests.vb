@@ -72,7 +72,7 @@ Public Class StaffTests
         Assert.Equal({"PrivateCollegeSurveyTool: Please enter the ID number of the Staff Member", "You must enter an ID number to continue."}, Enter(add, " "))
         Assert.Equal("You must enter an ID number that is not longer than 20 characters.", Enter(add, New String("1"c, 21))(1))
         ' An ID taken at any site opens nothing.
-        Assert.Single(Enter(add, "P1234"))
+        Assert.Equal("A staff member with this ID number already exists.", Enter(add, "P1234")(1))
         Assert.True(Visible("frmSelectEducator"))
         Enter(add, "800115 5009 087")
         Assert.True(Visible("frmEducatorData"))
@@ -205,6 +205,10 @@ Public Class StaffTests
         Fill(grid, (7, 5, "Smyth"), (12, 12, "6"), (3, 13, "Deaf"), (12, 14, "2"))
         Assert.Equal("", SaveDetails())
         Assert.Equal({"1 3 Mr AB Smyth 1 1  2 6 Deaf 2  2021 1151980"}, Saved(query))
+        ' No disability and no professional body are stored as 0.
+        Fill(grid, (12, 12, ""), (12, 14, ""))
+        Assert.Equal("", SaveDetails())
+        Assert.Equal({"1 3 Mr AB Smyth 1 1  2 0  0  2021 1151980"}, Saved(query))
         CloseAll()
     End Sub
 
@@ -293,7 +297,9 @@ Public Class StaffTests
                 Assert.Equal({"Please complete question 4.15 to continue"}, texts)
                 Assert.Equal(12L, stored)
                 Assert.Empty(Rows("select * from tbl_Lecturer_qualificationtypes"))
-                Assert.Equal({"12", ""}, Cells(form.gridQual, 3, 1, 3, 5))
+                ' The refused page keeps what was typed and stays unsaved.
+                Assert.Equal(reqv, Cell(form.gridQual, 3, 1))
+                Assert.Equal(Color.Yellow, form.cmdSave.BackColor)
             Else
                 Assert.Empty(texts)
                 Assert.Equal(If(reqv = "", DBNull.Value, CObj(CLng(reqv))), stored)

@@ -23,6 +23,21 @@ Public Class StartTests
         Forms.frmDatabase.txtDatabaseName.Text = name
         Dim texts = Answer(Sub() Forms.frmDatabase.cmdOk.PerformClick())
         Assert.Equal({"The database name already exists. Please supply another name."}, texts)
+        Assert.Equal(Cursors.Default, Forms.frmDatabase.Cursor)
+
+        ' With no template for the year, the error is shown once and the screen stays.
+        Dim template As String = IO.Path.Combine(Application.StartupPath, "PrivateCollege2021.mdb")
+        IO.File.Move(template, template & ".away")
+        Try
+            Forms.frmDatabase.txtDatabaseName.Text = "Other" & name
+            texts = Answer(Sub() Forms.frmDatabase.cmdOk.PerformClick())
+        Finally
+            IO.File.Move(template & ".away", template)
+        End Try
+        Assert.Single(texts)
+        Assert.StartsWith("The application has experienced an ERROR.", texts(0))
+        Assert.True(Visible("frmDatabase"))
+        Assert.Equal(Cursors.Default, Forms.frmDatabase.Cursor)
         CloseAll()
     End Sub
 
