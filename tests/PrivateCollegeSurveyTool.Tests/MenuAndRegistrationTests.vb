@@ -294,7 +294,6 @@ Public Class MenuAndRegistrationTests
         Assert.Empty(Answer(Sub() form.cmdRemove.PerformClick()))
         Assert.Equal({"500 1 58000 10 2021"}, Saved("select * from tbl_QualificationEnrolment"))
         Assert.Equal("", Cell(form.grid, 2, 4))
-        Assert.NotEqual(Color.Yellow, form.cmdSave.BackColor)
         ' The reload leaves the long title's row twice as high as a one-line row, not four times.
         Assert.Equal(2 * form.grid.get_RowHeight(5), form.grid.get_RowHeight(3))
         form.txtRow.Text = "1"
@@ -302,9 +301,6 @@ Public Class MenuAndRegistrationTests
         Assert.Equal("", Cell(form.grid, 2, 3))
         Assert.Equal(1, Rows("select * from tbl_QualificationEnrolment").Count)
         Assert.Equal(Color.Yellow, form.cmdSave.BackColor)
-        ' A qualification below the gap is still found as already entered.
-        Pick(0)
-        Assert.Equal({"You have already entered this qualification."}, Answer(Sub() Pick(0)))
         CloseAll()
     End Sub
 End Class

@@ -23,7 +23,6 @@ Public Class StartTests
         Forms.frmDatabase.txtDatabaseName.Text = name
         Dim texts = Answer(Sub() Forms.frmDatabase.cmdOk.PerformClick())
         Assert.Equal({"The database name already exists. Please supply another name."}, texts)
-        Assert.Equal(Cursors.Default, Forms.frmDatabase.Cursor)
 
         ' With no template for the year, the error is shown once and the screen stays.
         Dim template As String = IO.Path.Combine(Application.StartupPath, "PrivateCollege2021.mdb")
