@@ -408,8 +408,9 @@ Namespace AxFPSpread
             If painting OrElse Not Sheet.IsCurrentCellInEditMode Then Return
             ' A pasted text keeps only its digits in a number cell, as typing does.
             Dim box As Control = CType(sender, Control)
-            If kinds(ActiveCol, ActiveRow) = CellKind.Number AndAlso box.Text.Any(Function(ch) ch < "0"c OrElse ch > "9"c) Then
-                box.Text = New String(box.Text.Where(Function(ch) ch >= "0"c AndAlso ch <= "9"c).ToArray())
+            Dim digits As New String(box.Text.Where(Function(ch) ch >= "0"c AndAlso ch <= "9"c).ToArray())
+            If kinds(ActiveCol, ActiveRow) = CellKind.Number AndAlso digits <> box.Text Then
+                box.Text = digits
                 Return
             End If
             RaiseEvent EditChange(Me, New _DSpreadEvents_EditChangeEvent())
