@@ -138,7 +138,7 @@ Public Class frmAnnexure2
 
     End Sub
 
-    Private Sub frmAnnexure_Load(sender As Object, e As System.EventArgs) Handles Me.Load
+    Private Sub frmAnnexure2_Load(sender As Object, e As System.EventArgs) Handles Me.Load
         Me.AcceptButton = cmdNext
         GetAnnexure()
     End Sub

@@ -164,7 +164,7 @@ Public Class frmAnnexure3
         End If
     End Sub
 
-    Private Sub frmAnnexure_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmAnnexure3_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Sum of the codes up to 120 from earlier pages. It is read only here and added to this
         ' page's cells for the running total.
         Dim dt As DataTable = ExecuteResultQuery("Select SUM(Quantity) from tbl_AnnexureA where CollegeEmisNumber = " & gCollegeEMIS & " and CampusEmisnumber = " & gCampusEMIS & " and SurveyYear = " & gYear & " and CountryCD <= 120")

@@ -141,7 +141,7 @@ Public Class frmAnnexure4
 
     End Sub
 
-    Private Sub frmAnnexure_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmAnnexure4_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim strSQL As String
         Dim dt As DataTable
         ' This is the base for the running total in grid_EditChange. With no matching rows it

@@ -477,7 +477,7 @@ Public Class frmGeneralInformation2
     ''' The college name is written into the grid before the saved answers and the SETA ticks are
     ''' loaded.
     ''' </summary>
-    Private Sub frmGeneralInformation_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub frmGeneralInformation2_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Me.Text = "General Information Private College: " & gCampusName
         grid.SetText(6, 2, gCollegeName)
         LoadGeneralInfo()
@@ -488,7 +488,7 @@ Public Class frmGeneralInformation2
     ''' When gStatus is 0 at close, the whole application exits. The navigation handlers call
     ''' setStatus just before Me.Close.
     ''' </summary>
-    Private Sub frmGeneralInformation_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
+    Private Sub frmGeneralInformation2_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
         If gStatus = 0 Then
             ExitProgram()
         Else

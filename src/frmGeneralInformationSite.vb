@@ -1,7 +1,7 @@
 Public Class frmGeneralInformationSite
     Dim _provinceCD As Integer = 0
 
-    Private Sub frmGeneralInformation_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmGeneralInformationSite_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         'set form header
         Me.Text = "General Information Private College: " & gCampusName
         grid.SetText(6, 2, gCollegeName)                           'set college name
@@ -266,7 +266,7 @@ Public Class frmGeneralInformationSite
         Me.Cursor = Cursors.Default
     End Sub
 
-    Private Sub frmGeneralInformation_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub frmGeneralInformationSite_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' When gStatus is 0, closing the form exits the whole application.
         If gStatus = 0 Then
             ExitProgram()

@@ -112,7 +112,7 @@ Public Class frmStudentInfo
 
     End Sub
 
-    Private Sub frmLearnerInformation_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmStudentInfo_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.Text = "Student Registration Private College: " & gCampusName
 
         Me.Cursor = Cursors.WaitCursor

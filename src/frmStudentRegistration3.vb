@@ -49,7 +49,7 @@ Public Class frmStudentRegistration3
         cmdSave.BackColor = cmdMainMenu.BackColor
     End Sub
 
-    Private Sub frmStudenRegistration3_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub frmStudentRegistration3_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
 
         Me.Text = "Student Registration Private College: " & gCampusName
 
@@ -170,7 +170,7 @@ Public Class frmStudentRegistration3
         Me.Close()
     End Sub
 
-    Private Sub frmStudenRegistration3_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub frmStudentRegistration3_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' When gStatus is 0, closing this form ends the whole application.
         If gStatus = 0 Then
             ExitProgram()

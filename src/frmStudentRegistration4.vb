@@ -42,7 +42,7 @@ Public Class frmStudentRegistration4
         End If
     End Sub
 
-    Private Sub frmStudenRegistration4_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmStudentRegistration4_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.Text = "Student Registration Private College: " & gCampusName
         Cursor = Cursors.WaitCursor
 
@@ -153,7 +153,7 @@ Public Class frmStudentRegistration4
         Call Close()
     End Sub
 
-    Private Sub frmStudenRegistration4_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub frmStudentRegistration4_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' Closing the window any other way leaves gStatus at 0 and ends the program.
         If gStatus = 0 Then
             Call ExitProgram()

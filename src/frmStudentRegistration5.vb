@@ -37,7 +37,7 @@ Public Class frmStudentRegistration5
         ' Taking the Main Menu button's colour marks the page as saved.
         cmdSave.BackColor = cmdMainMenu.BackColor
     End Sub
-    Private Sub frmStudenRegistration5_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmStudentRegistration5_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         Me.Text = "Student Registration Private College: " & gCampusName
         Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
         grid.ClearRange(3, 4, 12, 15, True)
@@ -141,7 +141,7 @@ Public Class frmStudentRegistration5
     End Sub
 
 
-    Private Sub frmStudenRegistration5_FormClosing(sender As System.Object, e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
+    Private Sub frmStudentRegistration5_FormClosing(sender As System.Object, e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         If gStatus = 0 Then
             ExitProgram()
         Else
