@@ -96,7 +96,7 @@ Public Class frmSiteMenu
             If (((vcellvalue2 = "" Or vcellvalue2 = "0") And (vcellvalue3 <> "" Or vcellvalue <> ""))) _
             Or (vcellvalue2 <> "" And (vcellvalue3 = "" Or vcellvalue = "")) Then
 
-                BuildWarning(CStr(vcellvalue2), CStr(vcellvalue3), CStr(vcellvalue), tempRow)
+                BuildWarning(vcellvalue2, vcellvalue3, vcellvalue, tempRow)
                 Exit Sub
             End If
 

@@ -56,7 +56,7 @@ Public Class frmAnnexure3
         End If
         grid.Row = 28  'row with TOTAL of all nationals captured in Annexure A
         grid.Col = 5 'column with values captured in Quantity column
-        Dim CapturedTotal As String = grid.Text.ToString.Trim
+        Dim CapturedTotal As String = grid.Text.Trim
         If CapturedTotal = "" Then CapturedTotal = "0"
         Dim AnnexureTotal As String = (gTotalForeigners + gTotalSouthAfricans).ToString
         ' The totals are compared as text, with an empty cell counting as "0".

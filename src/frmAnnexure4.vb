@@ -58,7 +58,7 @@ Public Class frmAnnexure4
         End If
         grid.Row = 7
         grid.Col = 5
-        Dim strValue As String = grid.Text.ToString.Trim
+        Dim strValue As String = grid.Text.Trim
         If strValue = "" Then strValue = "0"
         Dim ExpectedValue As String
         ' Column 5, row 7 holds the grand total. It must equal foreigners plus South Africans, for
@@ -130,7 +130,7 @@ Public Class frmAnnexure4
         Dim ExpectedValue As String
         grid.Row = 7
         grid.Col = 5
-        strValue = grid.Text.ToString.Trim
+        strValue = grid.Text.Trim
         If strValue = "" Then strValue = "0"
         ExpectedValue = (gTotalForeigners + gTotalSouthAfricans).ToString
         If ExpectedValue <> strValue Then

@@ -32,7 +32,7 @@ Public Class frmSelectDatabase
         Dim fcount As Integer = 0
         Dim fname As String = ""
         For Each finf In dirfiles
-            fname = finf.Name.ToString
+            fname = finf.Name
             ' Takes names whose third-from-last character is "m". For "Campus.mdb" (length 10)
             ' that is Substring(7, 1) = "m", and the name is kept as "Campus". "Campus.ldb" gives
             ' "l" and is skipped.
@@ -54,8 +54,7 @@ Public Class frmSelectDatabase
     End Sub
 
     Private Sub CheckDirectory()
-        Dim b As Boolean = IO.Directory.Exists(DatabasePath)
-        If b = False Then
+        If Not IO.Directory.Exists(DatabasePath) Then
             Try
 
                 IO.Directory.CreateDirectory(DatabasePath)
@@ -166,9 +165,7 @@ Public Class frmSelectDatabase
                 Exit Sub
             End If
 
-            Dim c As Boolean = CollegeExists()
-
-            If c = True Then
+            If CollegeExists() = True Then
 
                 Me.Cursor = Cursors.Default
                 'college exists in this database

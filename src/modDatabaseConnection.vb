@@ -61,7 +61,6 @@ Module modDatabaseConnection
                     Dim da = New OleDbDataAdapter
                     da.SelectCommand = comm
                     Dim dt = New DataTable("Results")
-                    da.SelectCommand = comm
                     da.Fill(dt)
                     ' Returning inside Using still runs Finally and disposal, so the caller gets a
                     ' filled, disconnected table.

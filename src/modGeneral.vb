@@ -32,7 +32,7 @@ Module modGeneral
                     ' The command is wrapped in double quotes here but not in the string overload.
                     IO.File.AppendAllText(ErrorFile, "Error Executing: """ & command & """" & vbCrLf)
                 End If
-                IO.File.AppendAllText(ErrorFile, "Reason: " & ex.Message.ToString & vbCrLf)
+                IO.File.AppendAllText(ErrorFile, "Reason: " & ex.Message & vbCrLf)
                 IO.File.AppendAllText(ErrorFile, vbCrLf)
             End If
         End If
@@ -207,11 +207,11 @@ Module modGeneral
         MessageBox.Show(msg, title, MessageBoxButtons.OK, MessageBoxIcon.Error)
     End Sub
     Public Function ShowQuestion(msg As String, Optional title As String = "User Question?") As Boolean
-        ' These are DialogResult values, 6 for Yes and 7 for No; any other result counts as No.
-        Dim result As Integer = MessageBox.Show(msg, title, MessageBoxButtons.YesNo, MessageBoxIcon.Question)
-        If result = 7 Then
+        ' Any result other than Yes counts as No.
+        Dim result As DialogResult = MessageBox.Show(msg, title, MessageBoxButtons.YesNo, MessageBoxIcon.Question)
+        If result = DialogResult.No Then
             Return False
-        ElseIf result = 6 Then
+        ElseIf result = DialogResult.Yes Then
             Return True
         Else
             Return False
@@ -237,13 +237,11 @@ Module modGeneral
         Dim dtNationality As DataTable = ExecuteResultQuery("Select * from tbl_studentEnrolmentInternational where collegeemisnumber = " & gCollegeEMIS & " and campusemisnumber = " & gCampusEMIS & " and surveyyear = " & gYear)
         gTotalForeigners = 0
         gTotalSouthAfricans = 0
-        Dim drcurr As DataRow = Nothing
 
-        For Each drcurr In dtGender.Rows
+        For Each drcurr As DataRow In dtGender.Rows
             gTotalSouthAfricans += CInt(drcurr("quantity").ToString)
         Next
-        drcurr = Nothing
-        For Each drcurr In dtNationality.Rows
+        For Each drcurr As DataRow In dtNationality.Rows
             gTotalForeigners += CInt(drcurr("quantity").ToString)
         Next
         AreNationalTotalsSet = True
@@ -288,7 +286,7 @@ Module modGeneral
     Public Function TotalsMatch(grid As AxvaSpread, Col As Integer, Row As Integer, T25Total As Integer, TotalTitle As String, T25Row As String, Optional ManualTotal As Int32 = -1) As Boolean
         grid.Row = Row
         grid.Col = Col
-        Dim value As String = grid.Text.ToString.Trim
+        Dim value As String = grid.Text.Trim
         Dim intValue As Integer = 0
         If ManualTotal = -1 Then
             If Not Integer.TryParse(value, intValue) Then
