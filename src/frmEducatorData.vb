@@ -32,7 +32,7 @@ Public Class frmEducatorData
         Dim rowGENDERCD As String = ""
         Dim rowNATIONALITY As String = ""
         Dim rowDOB As String = ""
-        Dim ROWRACERCD As String = ""
+        Dim ROWRACECD As String = ""
         Dim ROWDISABCD As String = ""
         Dim ROWDISABOTHER As String = ""
 
@@ -120,7 +120,7 @@ Public Class frmEducatorData
 
         grid.Col = 12
         grid.Row = 11
-        ROWRACERCD = grid.Value.ToString
+        ROWRACECD = grid.Value.ToString
 
         grid.Col = 12
         grid.Row = 12
@@ -174,7 +174,7 @@ Public Class frmEducatorData
                                    & "Initials = '" & modDatabaseConnection.safesql(rowINITIALS) & "'," _
                                    & "gendercd = " & Val(rowGENDERCD) & "," _
                                    & "DateOfBirth = " & Val(rowDOB) & "," _
-                                   & "raceCD = " & Val(ROWRACERCD) & "," _
+                                   & "raceCD = " & Val(ROWRACECD) & "," _
                                    & "disabilityCD = " & Val(ROWDISABCD) & "," _
                                    & "disabilityother = '" & modDatabaseConnection.safesql(ROWDISABOTHER) & "'," _
                                    & "StaffCategoryCD=" & Val(rowSTATCAT) & "," _
@@ -187,7 +187,7 @@ Public Class frmEducatorData
 
 
             ExecuteNonResultQuery("insert into tbl_Personnel(CollegeEmisnumber,CampusEMISNumber,StaffCategoryCD,Title,Initials,Surname,IDNumber,GenderCD,CitizenStatusCD,Nationality,DateOfBirth,raceCD, disabilityCD,disabilityother,SurveyYear,profbody,profbodyname) values (" _
-                                 & gCollegeEMIS & "," & gCampusEMIS & "," & Val(rowSTATCAT) & ",'" & modDatabaseConnection.safesql(rowTITLE) & "','" & modDatabaseConnection.safesql(rowINITIALS) & "','" & modDatabaseConnection.safesql(rowSURNAME) & "','" & modDatabaseConnection.safesql(rowIDNUMBER) & "'," & Val(rowGENDERCD) & "," & Val(rowCITSTATCD) & ",'" & modDatabaseConnection.safesql(rowNATIONALITY) & "'," & Val(rowDOB) & "," & Val(ROWRACERCD) & "," & Val(ROWDISABCD) & ",'" & modDatabaseConnection.safesql(ROWDISABOTHER) & "'," & gYear & "," & Val(ROWPROFBODY) & ",'" & modDatabaseConnection.safesql(ROWPROFBODYNAME) & "')")
+                                 & gCollegeEMIS & "," & gCampusEMIS & "," & Val(rowSTATCAT) & ",'" & modDatabaseConnection.safesql(rowTITLE) & "','" & modDatabaseConnection.safesql(rowINITIALS) & "','" & modDatabaseConnection.safesql(rowSURNAME) & "','" & modDatabaseConnection.safesql(rowIDNUMBER) & "'," & Val(rowGENDERCD) & "," & Val(rowCITSTATCD) & ",'" & modDatabaseConnection.safesql(rowNATIONALITY) & "'," & Val(rowDOB) & "," & Val(ROWRACECD) & "," & Val(ROWDISABCD) & ",'" & modDatabaseConnection.safesql(ROWDISABOTHER) & "'," & gYear & "," & Val(ROWPROFBODY) & ",'" & modDatabaseConnection.safesql(ROWPROFBODYNAME) & "')")
         End If
         ' Restores the normal colour only after a successful write. Every validation exit above
         ' leaves the button yellow, so the Staff List and Qualifications prompts still fire.
@@ -262,17 +262,17 @@ Public Class frmEducatorData
                 ' leading zero, giving 7 digits: 1151980 gives "1980/01/15" and 12251975 gives
                 ' "1975/12/25". Lengths 1 to 6 leave the cell as it was.
                 If rowdob.Length >= 7 Then
-                    Dim le As Integer = rowdob.Length
-                    Dim yearFrom3IndexOfEnd As String = rowdob.Substring(le - 4)
+                    Dim length As Integer = rowdob.Length
+                    Dim yearPart As String = rowdob.Substring(length - 4)
 
-                    Dim monthFrom2To1 As String = ""
-                    If le = 8 Then
-                        monthFrom2To1 = rowdob.Substring(0, 2)
-                    ElseIf le = 7 Then
-                        monthFrom2To1 = "0" & rowdob.Substring(0, 1)
+                    Dim monthPart As String = ""
+                    If length = 8 Then
+                        monthPart = rowdob.Substring(0, 2)
+                    ElseIf length = 7 Then
+                        monthPart = "0" & rowdob.Substring(0, 1)
                     End If
-                    Dim dayEQLastTwo As String = rowdob.Substring(le - 6, 2)
-                    grid.SetText(3, 11, yearFrom3IndexOfEnd & "/" & monthFrom2To1 & "/" & dayEQLastTwo)
+                    Dim dayPart As String = rowdob.Substring(length - 6, 2)
+                    grid.SetText(3, 11, yearPart & "/" & monthPart & "/" & dayPart)
 
                 ElseIf rowdob.Length = 0 Then
                     'default DOB from the date part of the ID

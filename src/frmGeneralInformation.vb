@@ -171,7 +171,7 @@ Public Class frmGeneralInformation
         End If
 
         Dim PrincipalCell As String = GetSpreadCellValue(grid, 6, 27) 'Principal cell
-        Dim Principaltlkn As String = GetSpreadCellValue(grid, 13, 27) 'Principal telephone
+        Dim PrincipalTelephone As String = GetSpreadCellValue(grid, 13, 27) 'Principal telephone
         Dim PrincipalFax As String = GetSpreadCellValue(grid, 6, 28) 'Principal Fax
         Dim PrincipalFacsimile As String = GetSpreadCellValue(grid, 13, 28) ' Principal telefax
         Dim PrincipalEmail As String = GetSpreadCellValue(grid, 6, 29) 'Principal email
@@ -257,7 +257,7 @@ Public Class frmGeneralInformation
         safesql(Trim(physical_Building)) & "', Physical_Street = '" & safesql(Trim(physical_street_number)) & " " & _
         safesql(Trim(physical_street)) & "', Physical_City = '" & safesql(Trim(physical_city)) & _
         "', Physical_Code = '" & safesql(Trim(physical_code)) & "', Telephone2 = '" & safesql(Trim(telephone2)) & "', facsimile = '" & safesql(Trim(Facsimile)) & _
-        "', Telephone3 = '" & safesql(Trim(Principaltlkn)) & "', Fax1 = '" & safesql(Trim(PrincipalFax)) & "', Cellphone1 = '" & _
+        "', Telephone3 = '" & safesql(Trim(PrincipalTelephone)) & "', Fax1 = '" & safesql(Trim(PrincipalFax)) & "', Cellphone1 = '" & _
         safesql(Trim(PrincipalFacsimile)) & "', Email1 = '" & safesql(Trim(PrincipalEmail)) & "', Cellphone = '" & safesql(Trim(PrincipalCell)) & _
         "', email = '" & safesql(Trim(Email)) & "', website = '" & safesql(Trim(Website)) & _
         "', MISSystem = " & CInt(MISSystem) & ", MISManagerName = '" & _

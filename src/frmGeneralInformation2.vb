@@ -235,7 +235,7 @@ Public Class frmGeneralInformation2
         End If
 
         Dim GISLongitude As String = GetSpreadCellValue(grid, 6, 20)
-        Dim GISLAtitude As String = GetSpreadCellValue(grid, 6, 21)
+        Dim GISLatitude As String = GetSpreadCellValue(grid, 6, 21)
 
         If GISLongitude = "" Then
             ShowMessage("You need to enter the Longitude.", "User Message")
@@ -243,7 +243,7 @@ Public Class frmGeneralInformation2
         End If
 
 
-        If GISLAtitude = "" Then
+        If GISLatitude = "" Then
             ShowMessage("You need to enter the Latitude.", "User Message")
             Exit Sub
         End If
@@ -258,7 +258,7 @@ Public Class frmGeneralInformation2
 
         ' This accepts values above -35.000001 and below -21.999999. For example, -35.0 and -22.0
         ' both pass.
-        If Not IsNumeric(GISLAtitude) OrElse (CDbl(GISLAtitude) <= -35.000001 Or CDbl(GISLAtitude) >= -21.999999) Then
+        If Not IsNumeric(GISLatitude) OrElse (CDbl(GISLatitude) <= -35.000001 Or CDbl(GISLatitude) >= -21.999999) Then
             ShowMessage("Latitude value must be between -35 and -22.", "User Message")
             Exit Sub
         End If
@@ -294,7 +294,7 @@ Public Class frmGeneralInformation2
                             "AdaptedInfrastructure = " & CInt(AdaptedInfrastructure) & ", " &
                             "LifeSkills = " & CInt(LifeSkills) & ", " &
                             "GISLongitude = " & Trim(GISLongitude) & ", " &
-                            "GISlatitude = " & Trim(GISLAtitude) & ", " &
+                            "GISlatitude = " & Trim(GISLatitude) & ", " &
                             "collegetype = '" & Trim(CollegeType) & "'," &
                             "SurveyYear = " & gYear & " where CollegeEmisNumber = " & gCollegeEMIS & " and Campusnumber = " & gCampusEMIS)
         SaveSETA()
