@@ -5,7 +5,7 @@ Public Class frmAnnexure3
     Dim TotalNationals As String
     Private Sub cmdPrevious_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdPrevious.Click
         If cmdSave.BackColor = Color.Yellow Then
-            If ShowQuestion("You have NOT saved your data" & Chr(13) & Chr(10) & "Are you sure you want to continue without saving?", "Data has NOT been Saved") = False Then
+            If ShowQuestion("You have NOT saved your data" & vbCrLf & "Are you sure you want to continue without saving?", "Data has NOT been Saved") = False Then
                 Exit Sub
             End If
         End If
@@ -16,7 +16,7 @@ Public Class frmAnnexure3
 
     Private Sub cmdMainMenu_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdMainMenu.Click
         If cmdSave.BackColor = Color.Yellow Then
-            If ShowQuestion("You have NOT saved your data" & Chr(13) & Chr(10) & "Are you sure you want to continue without saving?", "Data has NOT been Saved") = False Then
+            If ShowQuestion("You have NOT saved your data" & vbCrLf & "Are you sure you want to continue without saving?", "Data has NOT been Saved") = False Then
                 Exit Sub
             End If
         End If
@@ -47,7 +47,7 @@ Public Class frmAnnexure3
         ' 28 equals gTotalForeigners + gTotalSouthAfricans, both read after SetInternationalTotals
         ' runs. A mismatch marks the cell red and leaves the database untouched.
         If gTotalSouthAfricans <> TotalNationals Then
-            MessageBox.Show("The Number of South African Nationals Captured here does not match2 those captured on Table 2.2 (2.2.1)" & Chr(13) & Chr(10) & "THE DATA WILL NOT BE SAVED UNLESS THE TOTALS MATCH.", "WARNING!", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            MessageBox.Show("The Number of South African Nationals Captured here does not match2 those captured on Table 2.2 (2.2.1)" & vbCrLf & "THE DATA WILL NOT BE SAVED UNLESS THE TOTALS MATCH.", "WARNING!", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             SetCellBackground(grid, 5, 25, Color.Red) 'col,row
             SetCellBackground(grid, 5, 28, Color.Red) 'col,row
             Exit Sub
@@ -61,7 +61,7 @@ Public Class frmAnnexure3
         Dim AnnexureTotal As String = (gTotalForeigners + gTotalSouthAfricans).ToString
         ' The totals are compared as text, with an empty cell counting as "0".
         If AnnexureTotal <> CapturedTotal Then
-            MessageBox.Show("The SUM of Nationals Captured in Annexure A does not match the Total captured on Table 2.2" & Chr(13) & Chr(10) & "THE DATA WILL NOT BE SAVED UNLESS THE TOTALS MATCH.", "WARNING!", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            MessageBox.Show("The SUM of Nationals Captured in Annexure A does not match the Total captured on Table 2.2" & vbCrLf & "THE DATA WILL NOT BE SAVED UNLESS THE TOTALS MATCH.", "WARNING!", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             SetCellBackground(grid, 5, 28, Color.Red) 'col,row
             Exit Sub
         Else
@@ -178,7 +178,7 @@ Public Class frmAnnexure3
 
     Private Sub cmdNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNext.Click
         If cmdSave.BackColor = Color.Yellow Then
-            If ShowQuestion("You have NOT saved your data" & Chr(13) & Chr(10) & "Are you sure you want to continue without saving?", "Data has NOT been Saved") = False Then
+            If ShowQuestion("You have NOT saved your data" & vbCrLf & "Are you sure you want to continue without saving?", "Data has NOT been Saved") = False Then
                 Exit Sub
             End If
         End If
@@ -202,21 +202,21 @@ Public Class frmAnnexure3
         ' plus the earlier pages' sum. For example, 40 from earlier pages and cells of 5 and 3
         ' give 48 in row 28.
         Dim Tot As Integer = 0
-        Dim Val As String
+        Dim cellText As String
         Dim cnt As Int32
         For cnt = 4 To 28
             grid.Col = 2
             grid.Row = cnt
-            Val = grid.Text.Trim
-            If Val <> "" Then
-                Tot = Tot + CInt(Val)
+            cellText = grid.Text.Trim
+            If cellText <> "" Then
+                Tot = Tot + CInt(cellText)
             End If
             grid.Col = 5
             grid.Row = cnt
-            Val = grid.Text.Trim
-            If Val <> "" Then
+            cellText = grid.Text.Trim
+            If cellText <> "" Then
                 If cnt <> 28 Then
-                    Tot = Tot + CInt(Val)
+                    Tot = Tot + CInt(cellText)
                 End If
             End If
         Next

@@ -3,7 +3,7 @@ Public Class frmLearnerInformation
     Private Sub cmdPrevious_Click(sender As System.Object, e As System.EventArgs) Handles cmdPrevious.Click
 
         If cmdSave.BackColor = Color.Yellow Then
-            If ShowQuestion("You have NOT saved your data" & Chr(13) & Chr(10) & _
+            If ShowQuestion("You have NOT saved your data" & vbCrLf & _
                            "Are you sure you want to continue without saving?", "Data has NOT been Saved") = False Then Exit Sub
         End If
 
@@ -17,7 +17,7 @@ Public Class frmLearnerInformation
     Private Sub cmdMainMenu_Click(sender As System.Object, e As System.EventArgs) Handles cmdMainMenu.Click
 
         If cmdSave.BackColor = Color.Yellow Then
-            If ShowQuestion("You have NOT saved your data" & Chr(13) & Chr(10) & _
+            If ShowQuestion("You have NOT saved your data" & vbCrLf & _
                            "Are you sure you want to continue without saving?", "Data has NOT been Saved") = False Then Exit Sub
         End If
 
@@ -128,32 +128,31 @@ Public Class frmLearnerInformation
 
         For Each r As DataRow In datatbl_OccQ1.Rows
 
-            ' Here x is the grid row and y the column, the reverse of the save loop. Field code 1
-            ' lands on row 4, so codes 1 to 12 fill rows 4 to 15.
-            Dim x As Integer = CType(r.Item("OrganisingFieldCD").ToString, Integer) + 3
-            Dim y As Integer = 0
+            ' Field code 1 lands on row 4, so codes 1 to 12 fill rows 4 to 15.
+            Dim gridRow As Integer = CType(r.Item("OrganisingFieldCD").ToString, Integer) + 3
+            Dim gridCol As Integer = 0
 
             'COLUMN
             Select Case CType(r.Item("racecd"), Integer)
                 Case 1
-                    If r.Item("gendercd") = 1 Then y = 3
-                    If r.Item("gendercd") = 2 Then y = 4
+                    If r.Item("gendercd") = 1 Then gridCol = 3
+                    If r.Item("gendercd") = 2 Then gridCol = 4
                 Case 2
-                    If r.Item("gendercd") = 1 Then y = 5
-                    If r.Item("gendercd") = 2 Then y = 6
+                    If r.Item("gendercd") = 1 Then gridCol = 5
+                    If r.Item("gendercd") = 2 Then gridCol = 6
                 Case 3
-                    If r.Item("gendercd") = 1 Then y = 7
-                    If r.Item("gendercd") = 2 Then y = 8
+                    If r.Item("gendercd") = 1 Then gridCol = 7
+                    If r.Item("gendercd") = 2 Then gridCol = 8
                 Case 4
-                    If r.Item("gendercd") = 1 Then y = 9
-                    If r.Item("gendercd") = 2 Then y = 10
+                    If r.Item("gendercd") = 1 Then gridCol = 9
+                    If r.Item("gendercd") = 2 Then gridCol = 10
                 Case 5
-                    If r.Item("gendercd") = 1 Then y = 11
-                    If r.Item("gendercd") = 2 Then y = 12
+                    If r.Item("gendercd") = 1 Then gridCol = 11
+                    If r.Item("gendercd") = 2 Then gridCol = 12
             End Select
 
             ' SetText takes column then row, so race 2, gender 2, field 1 writes column 6, row 4.
-            grid.SetText(y, x, r.Item("quantity").ToString)
+            grid.SetText(gridCol, gridRow, r.Item("quantity").ToString)
 
         Next
 
@@ -162,7 +161,7 @@ Public Class frmLearnerInformation
     Private Sub cmdNext_Click(sender As System.Object, e As System.EventArgs) Handles cmdNext.Click
 
         If cmdSave.BackColor = Color.Yellow Then
-            If ShowQuestion("You have NOT saved your data" & Chr(13) & Chr(10) & _
+            If ShowQuestion("You have NOT saved your data" & vbCrLf & _
                            "Are you sure you want to continue without saving?", "Data has NOT been Saved") = False Then Exit Sub
         End If
 

@@ -1,7 +1,7 @@
 Public Class frmLearnerInformationn
     Private Sub cmdPrevious_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdPrevious.Click
         If cmdSave.BackColor = Color.Yellow Then
-            If Not ShowQuestion("You have NOT saved your data" & Chr(13) & Chr(10) & "Are you sure you want to continue without saving?", "Data has NOT been Saved") Then
+            If Not ShowQuestion("You have NOT saved your data" & vbCrLf & "Are you sure you want to continue without saving?", "Data has NOT been Saved") Then
                 Exit Sub
             End If
         End If
@@ -15,7 +15,7 @@ Public Class frmLearnerInformationn
 
     Private Sub cmdMainMenu_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdMainMenu.Click
         If cmdSave.BackColor = Color.Yellow Then
-            If Not ShowQuestion("You have NOT saved your data" & Chr(13) & Chr(10) & "Are you sure you want to continue without saving?", "Data has NOT been Saved") Then
+            If Not ShowQuestion("You have NOT saved your data" & vbCrLf & "Are you sure you want to continue without saving?", "Data has NOT been Saved") Then
                 Exit Sub
             End If
         End If
@@ -116,7 +116,7 @@ Public Class frmLearnerInformationn
 
     Private Sub cmdNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNext.Click
         If cmdSave.BackColor = Color.Yellow Then
-            If Not ShowQuestion("You have NOT saved your data" & Chr(13) & Chr(10) & "Are you sure you want to continue without saving?", "Data has NOT been Saved") Then
+            If Not ShowQuestion("You have NOT saved your data" & vbCrLf & "Are you sure you want to continue without saving?", "Data has NOT been Saved") Then
                 Exit Sub
             End If
         End If

@@ -8,10 +8,7 @@ Public Class frmMainMenu
         txtCampus.Text = gCampusName
 
     End Sub
-    ''' <summary>
-    ''' This handler is wired to cmdReturn.Click, not to Button19.
-    ''' </summary>
-    Private Sub Button19_Click(sender As System.Object, e As System.EventArgs) Handles cmdReturn.Click
+    Private Sub cmdReturn_Click(sender As System.Object, e As System.EventArgs) Handles cmdReturn.Click
         frmSiteMenu.Show()
         setStatus()
         Me.Close()

@@ -172,7 +172,7 @@ Public Class frmOccQ
         cmdSave.BackColor = System.Drawing.Color.Yellow
     End Sub
     Private Function CheckForDuplicates(ByVal id As String) As Boolean
-        Dim val As Boolean = False
+        Dim found As Boolean = False
         For i = 3 To 180
             grid.Col = 2
             grid.Row = i
@@ -180,11 +180,11 @@ Public Class frmOccQ
             ' too.
             If grid.Value.ToString = "" Then Continue For
             If id = grid.Value.ToString Then
-                val = True
+                found = True
                 Exit For
             End If
         Next
-        Return val
+        Return found
     End Function
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)

@@ -1,7 +1,7 @@
 Public Class frmStudentRegistration6
     Private Sub cmdPrevious_Click(sender As System.Object, e As System.EventArgs) Handles cmdPrevious.Click
         If cmdSave.BackColor = Color.Yellow Then
-            If ShowQuestion("You have NOT saved your data" & Chr(13) & Chr(10) & "Are you sure you want to continue without saving?", "Data has NOT been Saved") = False Then Exit Sub
+            If ShowQuestion("You have NOT saved your data" & vbCrLf & "Are you sure you want to continue without saving?", "Data has NOT been Saved") = False Then Exit Sub
         End If
 
         frmStudentRegistration5.Show()
@@ -12,7 +12,7 @@ Public Class frmStudentRegistration6
     End Sub
     Private Sub cmdMainMenu_Click(sender As System.Object, e As System.EventArgs) Handles cmdMainMenu.Click
         If cmdSave.BackColor = Color.Yellow Then
-            If ShowQuestion("You have NOT saved your data" & Chr(13) & Chr(10) & "Are you sure you want to continue without saving?", "Data has NOT been Saved") = False Then Exit Sub
+            If ShowQuestion("You have NOT saved your data" & vbCrLf & "Are you sure you want to continue without saving?", "Data has NOT been Saved") = False Then Exit Sub
         End If
 
         frmMainMenu.Show()
@@ -132,7 +132,7 @@ Public Class frmStudentRegistration6
     End Sub
     Private Sub cmdNext_Click(sender As System.Object, e As System.EventArgs) Handles cmdNext.Click
         If cmdSave.BackColor = Color.Yellow Then
-            If ShowQuestion("You have NOT saved your data" & Chr(13) & Chr(10) & "Are you sure you want to continue without saving?", "Data has NOT been Saved") = False Then Exit Sub
+            If ShowQuestion("You have NOT saved your data" & vbCrLf & "Are you sure you want to continue without saving?", "Data has NOT been Saved") = False Then Exit Sub
         End If
 
         frmLearnerInformationn.Show()

@@ -283,7 +283,7 @@ Module modGeneral
     ''' as 0. Any other value is compared instead, while colouring still follows the cell text. A
     ''' mismatch warns and returns False.
     ''' </summary>
-    Public Function TotalsMatch(grid As AxvaSpread, Col As Integer, Row As Integer, T25Total As Integer, TotalTitle As String, T25Row As String, Optional ManualTotal As Int32 = -1) As Boolean
+    Public Function TotalsMatch(grid As AxvaSpread, Col As Integer, Row As Integer, T24Total As Integer, TotalTitle As String, T24Row As String, Optional ManualTotal As Int32 = -1) As Boolean
         grid.Row = Row
         grid.Col = Col
         Dim value As String = grid.Text.Trim
@@ -295,12 +295,12 @@ Module modGeneral
         Else
             intValue = ManualTotal
         End If
-        If T25Total <> intValue Then
+        If T24Total <> intValue Then
             ' Blank cells keep their colour so empty rows are not marked.
             If value <> "" Then
                 grid.BackColor = Color.Red
             End If
-            MessageBox.Show(String.Format("The Sum of {0} does not match the Total captured in Table 2.4 ({1}). " & vbCrLf & "THE DATA WILL NOT BE SAVED UNLESS THE TOTALS MATCH.", TotalTitle, T25Row), "WARNING!", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            MessageBox.Show(String.Format("The Sum of {0} does not match the Total captured in Table 2.4 ({1}). " & vbCrLf & "THE DATA WILL NOT BE SAVED UNLESS THE TOTALS MATCH.", TotalTitle, T24Row), "WARNING!", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Return False
         End If
         If value <> "" Then
